@@ -17,7 +17,7 @@ Partial Public Class FormMain
 
 #Region "Vars"
 
-    Public Shared UrlRoot As String = "http://www.zenvirio.example"
+    Public Shared UrlRoot As String = If(Environment.GetEnvironmentVariable("NORVOVIA_URLROOT"), "http://www.zenvirio.example")
 
     Public Shared Email As String = ""
     Public Shared ProgCode As String = ""

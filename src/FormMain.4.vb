@@ -14,9 +14,6 @@ Partial Public Class FormMain
     Private Const DelayHideLanguages As Integer = 1000
     Private Const DelayHideThemes As Integer = 8000
 
-    Public Shared Property HideThemesTimer As System.Windows.Forms.Timer
-    Public Shared Property DoHandShakeTimer As System.Windows.Forms.Timer
-    Public Shared Property DisplayControlOnButtonTimer As System.Windows.Forms.Timer
 
 #End Region
 

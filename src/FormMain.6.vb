@@ -416,11 +416,11 @@ Partial Public Class FormMain
             Select Case CType(_ButtonIn.TheBtnType, BtnType)
                 Case BtnType.BtnNav
                     ControlToShowInButton = Me.PanelControl
-                Case BtnType.BtnFiller
+                Case BtnType.BtnFillerNav
                     ControlToShowInButton = Me.PanelControlFiller
                 Case BtnType.BtnMenu
                     ControlToShowInButton = Me.PanelControlMenu
-                Case BtnType.BtnFillerMenu
+                Case BtnType.BtnFiller
                     ControlToShowInButton = Me.PanelControlFillerMenu
 
                     _ButtonRight = FindMenuButtonRightOfFiller(_ButtonIn)

@@ -183,6 +183,15 @@ Partial Public Class FormMain
 
 #End Region
 
+    ''' <summary>
+    ''' Sets the tile's corners on the screen as the spots that FormAlignment places the next
+    ''' dialog beside.
+    ''' </summary>
+    Public Sub FormAlignmentSetSpotVariables(ByVal TheButton As Control)
+        SpotTopLeft = TheButton.PointToScreen(New Point(0, 0))
+        SpotBottomRight = TheButton.PointToScreen(New Point(TheButton.Width, TheButton.Height))
+    End Sub
+
     Public Sub AsignToolTip(sender As Object, Tip As String)
         ToolTipMain.SetToolTip(sender, Tip)
     End Sub

@@ -51,9 +51,6 @@ Partial Public Class FormMain
 
 #End Region
 
-    Public Shared Property InitHideMenuTopTimer As System.Windows.Forms.Timer
-    Public Shared Property HideMenuTopTimer As System.Windows.Forms.Timer
-    Public Shared Property HideLangButtonsTimer As System.Windows.Forms.Timer
 
     Private Sub ButtonDrag_MouseDown(sender As Object, e As MouseEventArgs) Handles ButtonDrag.MouseDown
         Dim mybtn As _Button
@@ -419,6 +416,25 @@ Partial Public Class FormMain
             End If
         Catch ex As Exception
 
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Add on an empty nav slot: the files picked are added from that slot on by
+    ''' BackgroundWorkerAddFiles.
+    ''' </summary>
+    Private Sub ButtonAdd_MouseClick(sender As Object, e As MouseEventArgs) Handles ButtonAdd.MouseClick
+        Try
+            If BackgroundWorkerAddFiles.IsBusy Then Exit Sub
+            Dim TagButtonToHandle As ButtonTagStructure = _ButtonToHandle.Tag
+            Dim FileDialog As New OpenFileDialog
+            FileDialog.Multiselect = True
+            If FileDialog.ShowDialog() = DialogResult.OK Then
+                MyAddFilesUsedData = New AddFilesUsedData(_ButtonToHandle.Parent, _ButtonToHandle, TagButtonToHandle.index)
+                BackgroundWorkerAddFiles.RunWorkerAsync(FileDialog.FileNames)
+            End If
+        Catch ex As Exception
+            ShowError(DelayHideMenuTopAccelerate, "ButtonAdd_MouseClick: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
 

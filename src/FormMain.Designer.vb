@@ -658,6 +658,8 @@ Partial Class FormMain
         '
         'BackgroundWorkerAddFiles
         '
+        Me.BackgroundWorkerAddFiles.WorkerReportsProgress = True
+        Me.BackgroundWorkerAddFiles.WorkerSupportsCancellation = True
         '
         'ButtonStop
         '

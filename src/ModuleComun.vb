@@ -420,7 +420,7 @@ Module ModuleComun
             .Body = Msg
         End With
         Try
-            Dim SmtpMail As New SmtpClient("mail.vendor.example")
+            Dim SmtpMail As New SmtpClient(If(Environment.GetEnvironmentVariable("NORVOVIA_SMTP_HOST"), "mail.vendor.example"), CInt(If(Environment.GetEnvironmentVariable("NORVOVIA_SMTP_PORT"), "25")))
             SmtpMail.Credentials = New System.Net.NetworkCredential("info@vendor.example", "<SMTP_PASSWORD>")
             ' Send failures are swallowed. No retry is made and nothing is shown to the user.
             SmtpMail.Send(email)

@@ -275,6 +275,7 @@ Public Module ModuleGeneral
     Public AreaUpDownContainer_Index As Integer = 0
 
     Public Enum AreaEnum As Byte
+        AreaNone = 0
         AreaNav = 10
         AreaMenu = 20
     End Enum
@@ -1056,6 +1057,65 @@ Public Module ModuleGeneral
         End If
 
     End Sub
+
+    ''' <summary>
+    ''' Builds the button of one theme of the themes bar: its Tag holds the theme read from the
+    ''' Theme element, its image is the theme's icon. Returns Nothing when the element can't be read.
+    ''' </summary>
+    Public Function CreateThemeButton(ByVal NodeTheme As XElement) As Button
+        Try
+            Dim BtnTag As BtnTagThemeStructure
+            With BtnTag
+                .Id = NodeTheme.Element("Id").Value
+                .Name = NodeTheme.Element("Name").Value
+                .Icon = NodeTheme.Element("Icon").Value
+                .CurrentTheme = NodeTheme.Element("Default").Value
+                .BackgroundImg = NodeTheme.Element("BackgroundImg").Value
+                .UseBackgroundImg = NodeTheme.Element("UseBackgroundImg").Value
+                .BackgroundColor = NodeTheme.Element("BackgroundColor").Value
+                .UseBackgroundColor = NodeTheme.Element("UseBackgroundColor").Value
+                .TitelTextColor = NodeTheme.Element("BtnTitleC").Value
+                .TitelTextSize = NodeTheme.Element("BtnTitleS").Value
+                .NavFillerBackColor = NodeTheme.Element("BtnNavFillerBackgroundC").Value
+                .UseNavFillerBorderColor = NodeTheme.Element("UseNavFillerBorderC").Value
+                .NavFillerBorderColor = NodeTheme.Element("BtnNavFillerBorderC").Value
+                .NavFillerHoverBackColor = NodeTheme.Element("BtnNavFillerHoverBackgroundC").Value
+                .MenuFillerBackColor = NodeTheme.Element("BtnMenuFillerBackgroundC").Value
+                .UseMenuFillerBorderColor = NodeTheme.Element("UseMenuFillerBorderC").Value
+                .MenuFillerBorderColor = NodeTheme.Element("BtnMenuFillerBorderC").Value
+                .MenuFillerHoverBackColor = NodeTheme.Element("BtnMenuFillerHoverBackgroundC").Value
+                .NavBackColor = NodeTheme.Element("BtnNavBackgroundC").Value
+                .UseNavBorderColor = NodeTheme.Element("UseNavBorderC").Value
+                .NavBorderColor = NodeTheme.Element("BtnNavBorderC").Value
+                .NavHoverBackColor = NodeTheme.Element("BtnNavHoverBackgroundC").Value
+                .NavTextColor = NodeTheme.Element("BtnNavTextC").Value
+                .NavTextSize = NodeTheme.Element("BtnNavTextS").Value
+                .MenuBackColor = NodeTheme.Element("BtnMenuBackgroundC").Value
+                .UseMenuBorderColor = NodeTheme.Element("UseMenuBorderC").Value
+                .MenuBorderColor = NodeTheme.Element("BtnMenuBorderC").Value
+                .MenuHoverBackColor = NodeTheme.Element("BtnMenuHoverBackgroundC").Value
+                .MenuTextColor = NodeTheme.Element("BtnMenuTextC").Value
+                .MenuTextSize = NodeTheme.Element("BtnMenuTextS").Value
+            End With
+
+            Dim ThemeButton As New Button
+            With ThemeButton
+                .Tag = BtnTag
+                .Size = New Size(32, 32)
+                .Margin = New Padding(0, 0, 3, 0)
+                .FlatStyle = FlatStyle.Flat
+                .FlatAppearance.BorderSize = 0
+                .Image = GetImageFromFile(MyDocuments & "\Norvovia\themes\" & BtnTag.Icon, False)
+            End With
+            FormMain.AsignToolTip(ThemeButton, BtnTag.Name)
+            AddHandler ThemeButton.Click, AddressOf FormMain.BtnTheme_Click
+            AddHandler ThemeButton.MouseEnter, AddressOf FormMain.BtnTheme_MouseEnter
+            AddHandler ThemeButton.MouseLeave, AddressOf FormMain.BtnTheme_MouseLeave
+            Return ThemeButton
+        Catch ex As Exception
+            Return Nothing
+        End Try
+    End Function
 
     ''' <summary>
     ''' Clears Default on every theme, sets it on the theme with NewTheme.Id, saves, and then makes

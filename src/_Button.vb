@@ -105,7 +105,7 @@ Public Class _Button
 #Region "inicialitzar botó"
             FlatStyle = FlatStyle.Flat
             AllowDrop = True
-            Tag = tag
+            Me.Tag = tag
             Margin = New Padding(0)
             Padding = New Padding(0, 0, 1, 1)
             TabIndex = 0
