@@ -323,7 +323,7 @@ Partial Public Class FormMain
                 FolderPath = FolderSelectedPath
                 ' The text after the last backslash becomes the title, e.g. C:\Users\Docs gives
                 ' Docs. A path with no backslash is kept whole.
-                FolderName = Mid(FolderPath, InStrRev(FolderPath, "\") + 1)
+                FolderName = Mid(FolderPath, InStrRev(FolderPath, IO.Path.DirectorySeparatorChar) + 1)
                 PathButtonIndexToDel = TagButtonToHandle.index
 
                 'DELETE THE BUTTON IN PANEL

@@ -545,8 +545,8 @@ Partial Public Class FormMain
             MyAddFilesUsedData.ProgressIndex = MyAddFilesUsedData.ProgressIndex + 1
 
             ' For example, "C:\dir\file.txt" gives FPath "C:\dir" and FName "FILE".
-            FPath = Mid(EnlaceImg, 1, InStrRev(EnlaceImg, "\") - 1)
-            FName = Mid(EnlaceImg, InStrRev(EnlaceImg, "\") + 1, InStrRev(EnlaceImg, ".") - InStrRev(EnlaceImg, "\") - 1).ToUpper
+            FPath = Mid(EnlaceImg, 1, InStrRev(EnlaceImg, IO.Path.DirectorySeparatorChar) - 1)
+            FName = Mid(EnlaceImg, InStrRev(EnlaceImg, IO.Path.DirectorySeparatorChar) + 1, InStrRev(EnlaceImg, ".") - InStrRev(EnlaceImg, IO.Path.DirectorySeparatorChar) - 1).ToUpper
 
             ' This replaces the tag read from the button above; only the index of the slot carries
             ' over.

@@ -208,7 +208,7 @@ Public Class FormModify
             If openFileDialog1.ShowDialog() = DialogResult.OK Then
                 ' The chosen folder is remembered for the next image pick, here and for the small
                 ' image.
-                DefaultGetImageDir = Mid(openFileDialog1.FileName, 1, InStrRev(openFileDialog1.FileName, "\") - 1)
+                DefaultGetImageDir = Mid(openFileDialog1.FileName, 1, InStrRev(openFileDialog1.FileName, IO.Path.DirectorySeparatorChar) - 1)
                 ' The stored name is the current time stamp plus the chosen file's extension, such
                 ' as a stamp followed by ".png", so each pick gets its own file in the imgs
                 ' folder.
@@ -267,13 +267,13 @@ Public Class FormModify
 
             If openFileDialog1.ShowDialog() = DialogResult.OK Then
                 TextBoxEnlace.Text = openFileDialog1.FileName
-                TextBoxDir.Text = Mid(TextBoxEnlace.Text, 1, InStrRev(TextBoxEnlace.Text, "\") - 1)
+                TextBoxDir.Text = Mid(TextBoxEnlace.Text, 1, InStrRev(TextBoxEnlace.Text, IO.Path.DirectorySeparatorChar) - 1)
                 DefaultGetProgDir = TextBoxDir.Text
 
                 ' A title is filled only when empty, from the file name without extension in upper
                 ' case: "C:\Tools\notepad.exe" gives "NOTEPAD".
-                If TextBoxName.Text = "" Then TextBoxName.Text = Mid(TextBoxEnlace.Text, InStrRev(TextBoxEnlace.Text, "\") + 1, InStrRev(TextBoxEnlace.Text, ".") _
-                                                                                - InStrRev(TextBoxEnlace.Text, "\") - 1).ToUpper
+                If TextBoxName.Text = "" Then TextBoxName.Text = Mid(TextBoxEnlace.Text, InStrRev(TextBoxEnlace.Text, IO.Path.DirectorySeparatorChar) + 1, InStrRev(TextBoxEnlace.Text, ".") _
+                                                                                - InStrRev(TextBoxEnlace.Text, IO.Path.DirectorySeparatorChar) - 1).ToUpper
             End If
         Catch ex As Exception
             ShowError(10, "FormModify/ButtonGetPath_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
@@ -296,7 +296,7 @@ Public Class FormModify
             openFileDialog1.RestoreDirectory = True
 
             If openFileDialog1.ShowDialog() = DialogResult.OK Then
-                DefaultGetImageDir = Mid(openFileDialog1.FileName, 1, InStrRev(openFileDialog1.FileName, "\") - 1)
+                DefaultGetImageDir = Mid(openFileDialog1.FileName, 1, InStrRev(openFileDialog1.FileName, IO.Path.DirectorySeparatorChar) - 1)
                 HoraActual &= Mid(openFileDialog1.FileName, InStrRev(openFileDialog1.FileName, "."))
                 ' Small images are resized to 32 by 32.
                 ImageResizeAndSave(openFileDialog1.FileName, MyDocuments & "\Norvovia\imgs\" & HoraActual, 32, 32)

@@ -221,7 +221,7 @@ Public Class FormModifyMenu
             ' Determine whether the user selected a file from the OpenFileDialog. 
             If ofd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 'Set image dir
-                DefaultGetImageDir = Mid(ofd.FileName, 1, InStrRev(ofd.FileName, "\") - 1)
+                DefaultGetImageDir = Mid(ofd.FileName, 1, InStrRev(ofd.FileName, IO.Path.DirectorySeparatorChar) - 1)
                 ' Keeps the folder and the extension of the picked file, e.g. C:\Pics\cat.png
                 ' gives C:\Pics as the next start folder and a stored name ending in .png. A file
                 ' name without a dot makes InStrRev return 0 and Mid throw, which the catch
@@ -262,7 +262,7 @@ Public Class FormModifyMenu
             ' Determine whether the user selected a file from the OpenFileDialog. 
             If ofd.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 'Set image dir
-                DefaultGetImageDir = Mid(ofd.FileName, 1, InStrRev(ofd.FileName, "\") - 1)
+                DefaultGetImageDir = Mid(ofd.FileName, 1, InStrRev(ofd.FileName, IO.Path.DirectorySeparatorChar) - 1)
                 ImgSmallNewName &= Mid(ofd.FileName, InStrRev(ofd.FileName, "."))
 
                 ImageResizeAndSave(ofd.FileName, MyDocuments & "\Norvovia\imgs\" & ImgSmallNewName, 32, 32)

@@ -453,7 +453,7 @@ Module ModuleComun
 
             For Each currentFile In myFiles
                 'Check if filename is used, is not in DataSearch, remove the file.
-                If DataSearch.ToUpper.Contains("#" & Mid(currentFile.ToUpper, InStrRev(currentFile, "\") + 1)) = False Then
+                If DataSearch.ToUpper.Contains("#" & Mid(currentFile.ToUpper, InStrRev(currentFile, IO.Path.DirectorySeparatorChar) + 1)) = False Then
                     File.Delete(currentFile)
                 End If
             Next
@@ -469,7 +469,7 @@ Module ModuleComun
 
             For Each currentFileThemes In myFiles
                 'Check if filename is used, is not in DataSearch, remove the file.
-                If DataSearch.ToUpper.Contains("#" & Mid(currentFileThemes.ToUpper, InStrRev(currentFileThemes, "\") + 1)) = False Then
+                If DataSearch.ToUpper.Contains("#" & Mid(currentFileThemes.ToUpper, InStrRev(currentFileThemes, IO.Path.DirectorySeparatorChar) + 1)) = False Then
                     File.Delete(currentFileThemes)
                 End If
             Next

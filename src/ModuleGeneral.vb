@@ -835,7 +835,7 @@ Public Module ModuleGeneral
             End If
 
             'Get Source Width/Height
-            System_Drawing_Image = Drawing.Image.FromFile(strImageSrcPath)
+            System_Drawing_Image = Drawing.Image.FromFile(strImageSrcPath.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
             ' Requested sizes larger than the source are cut to the source size, so images are
             ' never enlarged. A size of 0 is derived from the other one to keep the aspect ratio,
@@ -872,7 +872,7 @@ Public Module ModuleGeneral
             End If
 
             'Save the resized file as the destination path using the original ImageFormat
-            System_Drawing_Bitmap.Save(strImageDesPath, System_Drawing_Imaging_ImageFormat)
+            System_Drawing_Bitmap.Save(strImageDesPath.Replace("\"c, IO.Path.DirectorySeparatorChar), System_Drawing_Imaging_ImageFormat)
 
             System_Drawing_Bitmap.Dispose()
 
@@ -1246,7 +1246,7 @@ Public Module ModuleGeneral
     Public Function GetImageFromFile(ByVal FullPath As String, ByVal Large As Boolean) As Image
         Try
             If File.Exists(FullPath) Then
-                Return Image.FromFile(FullPath)
+                Return Image.FromFile(FullPath.Replace("\"c, IO.Path.DirectorySeparatorChar))
             ElseIf Large Then
                 Return My.Resources.FotoLargeLost
             Else

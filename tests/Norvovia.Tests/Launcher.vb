@@ -1,0 +1,157 @@
+Imports System.Collections.Concurrent
+Imports System.Runtime.ExceptionServices
+Imports System.Threading
+Imports Norvovia
+
+''' <summary>
+''' Starts the launcher the way My.MyApplication does, in a data folder made anew, always on one
+''' thread (My.Forms keeps one FormMain per thread). The licence check stays in force: the job runs
+''' in the window while the registration prompt of the handshake is up, and then registration is
+''' declined, which ends the program.
+''' </summary>
+Public Class Launcher
+
+    Private Shared ReadOnly Work As New BlockingCollection(Of Action)()
+    ''' <summary>Answers for the dialogs the job opens, in the order they show.</summary>
+    Public Shared ReadOnly Answers As New Queue(Of Action(Of Form))()
+    Private Shared Unexpected As String
+
+    Shared Sub New()
+        Dim UiThread As New Thread(Sub()
+                                       For Each Item As Action In Work.GetConsumingEnumerable()
+                                           Item()
+                                       Next
+                                   End Sub)
+        UiThread.SetApartmentState(ApartmentState.STA)
+        UiThread.IsBackground = True
+        UiThread.Start()
+    End Sub
+
+    Public Shared ReadOnly Property Main As FormMain
+        Get
+            Return Global.Norvovia.My.MyProject.Forms.FormMain
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property DataFolder As String
+        Get
+            Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Norvovia")
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property ProgramFolder As String
+        Get
+            Return Path.GetDirectoryName(GetType(FormMain).Assembly.Location)
+        End Get
+    End Property
+
+    ''' <summary>Runs action on the program's thread and hands back what it threw.</summary>
+    Public Shared Sub OnUiThread(action As Action)
+        Dim Failure As ExceptionDispatchInfo = Nothing
+        Using Done As New ManualResetEventSlim()
+            Work.Add(Sub()
+                         Try
+                             action()
+                         Catch ex As Exception
+                             Failure = ExceptionDispatchInfo.Capture(ex)
+                         Finally
+                             Done.Set()
+                         End Try
+                     End Sub)
+            If Not Done.Wait(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("the program's thread hangs")
+        End Using
+        If Failure IsNot Nothing Then Failure.Throw()
+    End Sub
+
+    ''' <summary>
+    ''' First start in a new data folder (prepare may lay files in the Documents folder first),
+    ''' then job behind the licence prompt; returns when the program has ended.
+    ''' </summary>
+    Public Shared Sub Run(job As Action, Optional prepare As Action = Nothing, Optional licence As Action(Of FormMsgBox) = Nothing)
+        OnUiThread(Sub()
+                       Dim Documents As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+                       For Each Folder As String In {"Norvovia", "Zenvirio", "ZenvirioLight"}
+                           If Directory.Exists(Path.Combine(Documents, Folder)) Then Directory.Delete(Path.Combine(Documents, Folder), True)
+                       Next
+                       If prepare IsNot Nothing Then prepare()
+                       Environment.CurrentDirectory = ProgramFolder
+                       Unexpected = Nothing
+                       Dim JobFailure As ExceptionDispatchInfo = Nothing
+                       Dim JobDone As Boolean = False
+                       Dim Registration As New System.Windows.Forms.Timer() With {.Interval = 100}
+                       Dim Dialogs As New System.Windows.Forms.Timer() With {.Interval = 100}
+                       AddHandler Dialogs.Tick, Sub() AnswerDialog()
+                       AddHandler Registration.Tick,
+                           Sub()
+                               Dim Prompt As FormMsgBox = FormMain.frmMsg
+                               If Prompt Is Nothing OrElse Not Prompt.Visible OrElse Answers.Count > 0 Then Exit Sub
+                               If Not IsRegistrationPrompt(Prompt) Then Exit Sub
+                               Registration.Stop()
+                               If licence IsNot Nothing Then
+                                   licence(Prompt)
+                                   Exit Sub
+                               End If
+                               Try
+                                   If job IsNot Nothing Then job()
+                               Catch ex As Exception
+                                   JobFailure = ExceptionDispatchInfo.Capture(ex)
+                               End Try
+                               JobDone = True
+                               Answers.Clear()
+                               If Not Prompt.IsDisposed Then Prompt.ButtonAlternative.PerformClick()
+                           End Sub
+                       Registration.Start()
+                       Dialogs.Start()
+                       Try
+                           Dim Window As FormMain = Main
+                           Window.Show()
+                           If Not Pump(Function() Window.IsDisposed OrElse Application.OpenForms.Count = 0, 120) Then Throw New TimeoutException("the program did not end")
+                       Finally
+                           Registration.Stop()
+                           Dialogs.Stop()
+                           For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                               Open.Dispose()
+                           Next
+                           Application.DoEvents()
+                       End Try
+                       If JobFailure IsNot Nothing Then JobFailure.Throw()
+                       If Unexpected IsNot Nothing Then Throw New Exception("unexpected message: " & Unexpected)
+                   End Sub)
+    End Sub
+
+    Private Shared Function IsRegistrationPrompt(Prompt As FormMsgBox) As Boolean
+        Return Prompt.TextBoxMsg.Text.StartsWith(Split(ModuleGeneral.DataRowLanguageTexts("MsgBox12").ToString, "#")(0))
+    End Function
+
+    ''' <summary>Handles the dialog on top: the next queued answer, or an unexpected message is noted and closed.</summary>
+    Private Shared Sub AnswerDialog()
+        Dim Dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
+        If Dialog Is Nothing Then Exit Sub
+        If Answers.Count > 0 Then
+            Answers.Dequeue()(Dialog)
+        ElseIf TypeOf Dialog Is FormMsgBox AndAlso Not IsRegistrationPrompt(Dialog) Then
+            Unexpected = CType(Dialog, FormMsgBox).TextBoxMsg.Text
+            CType(Dialog, FormMsgBox).ButtonDefault.PerformClick()
+        End If
+    End Sub
+
+    ''' <summary>Lets the program work (timers, workers, dialogs) until done holds or the seconds pass.</summary>
+    Public Shared Function Pump(done As Func(Of Boolean), Optional seconds As Integer = 10) As Boolean
+        Dim Deadline As Date = Now.AddSeconds(seconds)
+        Do Until done()
+            If Now > Deadline Then Return False
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+        Return True
+    End Function
+
+    ''' <summary>Answers a FormMsgBox with its first (True) or second button.</summary>
+    Public Shared Sub Reply(first As Boolean)
+        Answers.Enqueue(Sub(f)
+                            Dim Box As FormMsgBox = f
+                            If first Then Box.ButtonDefault.PerformClick() Else Box.ButtonAlternative.PerformClick()
+                        End Sub)
+    End Sub
+
+End Class

@@ -1,0 +1,43 @@
+Imports Norvovia
+
+''' <summary>Finds the program's tiles in its window.</summary>
+Public Module Tiles
+
+    Public Function AllTiles(Parent As Control) As IEnumerable(Of _Button)
+        Return Parent.Controls.Cast(Of Control)().SelectMany(Function(c) If(TypeOf c Is _Button, {CType(c, _Button)}, AllTiles(c)))
+    End Function
+
+    Public Function TagOf(Tile As _Button) As ModuleGeneral.ButtonTagStructure
+        Return Tile.Tag
+    End Function
+
+    ''' <summary>The tiles of the visible containers of one side: Panel1 holds the nav tiles, Panel2 the menu tiles.</summary>
+    Public Function Shown(Side As SplitterPanel) As List(Of _Button)
+        Return Side.Controls.Cast(Of Control)().Where(Function(c) c.Visible).SelectMany(Function(c) AllTiles(c)).ToList()
+    End Function
+
+    Public Function MenuTile(Title As String) As _Button
+        Return Shown(Launcher.Main.SplitContainerCenter.Panel2).First(Function(t) TagOf(t).name = Title)
+    End Function
+
+    Public Function ShownNav() As List(Of _Button)
+        Return Shown(Launcher.Main.SplitContainerCenter.Panel1)
+    End Function
+
+    Public Function NavTile(Title As String) As _Button
+        Return ShownNav().First(Function(t) TagOf(t).name = Title)
+    End Function
+
+    ''' <summary>Moves the pointer onto a tile as a user does, and lets the hover timers run.</summary>
+    Public Sub Hover(Tile As _Button)
+        Cursor.Position = Tile.PointToScreen(New Point(Tile.Width \ 2, Tile.Height \ 2))
+        Launcher.Main._Button_MouseEnter(Tile, EventArgs.Empty)
+        Launcher.Pump(Function() False, 1)
+    End Sub
+
+    ''' <summary>A datos.xml menu tree for tests: titles nested as given, leaves with a path are programs.</summary>
+    Public Function Item(Title As String, Path As String, ParamArray Children As XElement()) As XElement
+        Return New XElement("ITEM", New XAttribute("title", Title), New XAttribute("path", Path), New XAttribute("par", ""), New XAttribute("runin", ""), Children)
+    End Function
+
+End Module
