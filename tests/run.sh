@@ -27,8 +27,8 @@ export HOME="$work/home" MONO_IOMAP=all MONO_REGISTRY_PATH="$work/registry"
 export NORVOVIA_URLROOT=http://127.0.0.1:8731 NORVOVIA_SMTP_HOST=127.0.0.1 NORVOVIA_SMTP_PORT=8025
 export NORVOVIA_MAILDIR="$work/mail"
 status=0
-mono "$runner/xunit.console.exe" "$top/tests/Norvovia.Tests/bin/Debug/Norvovia.Tests.dll" \
-  -parallel none -noshadow -xml "$work/results.xml" "$@" || status=$?
+mono --debug "$runner/xunit.console.exe" "$top/tests/Norvovia.Tests/bin/Debug/Norvovia.Tests.dll" \
+  -parallel none -noshadow -noappdomain -xml "$work/results.xml" "$@" || status=$?
 python3 - "$work/results.xml" <<'PY'
 import sys, xml.etree.ElementTree as ET
 a = ET.parse(sys.argv[1]).getroot().find('assembly')

@@ -15,6 +15,7 @@ Public Class Launcher
     ''' <summary>Answers for the dialogs the job opens, in the order they show.</summary>
     Public Shared ReadOnly Answers As New Queue(Of Action(Of Form))()
     Private Shared Unexpected As String
+    Private Shared FirstState As List(Of KeyValuePair(Of Reflection.FieldInfo, Object))
 
     Shared Sub New()
         Dim UiThread As New Thread(Sub()
@@ -75,6 +76,7 @@ Public Class Launcher
                        Next
                        If prepare IsNot Nothing Then prepare()
                        Environment.CurrentDirectory = ProgramFolder
+                       FreshProcess()
                        Unexpected = Nothing
                        Dim JobFailure As ExceptionDispatchInfo = Nothing
                        Dim JobDone As Boolean = False
@@ -102,13 +104,14 @@ Public Class Launcher
                            End Sub
                        Registration.Start()
                        Dialogs.Start()
+                       Dim Window As FormMain = Main
                        Try
-                           Dim Window As FormMain = Main
                            Window.Show()
                            If Not Pump(Function() Window.IsDisposed OrElse Application.OpenForms.Count = 0, 120) Then Throw New TimeoutException("the program did not end")
                        Finally
                            Registration.Stop()
                            Dialogs.Stop()
+                           Window.Dispose()
                            For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                Open.Dispose()
                            Next
@@ -119,6 +122,26 @@ Public Class Launcher
                    End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Each start of the program is a new process: the shared state of its classes and modules
+    ''' goes back to what it was before the first start in this test process.
+    ''' </summary>
+    Private Shared Sub FreshProcess()
+        Dim Program As Reflection.Assembly = GetType(FormMain).Assembly
+        If FirstState Is Nothing Then
+            FirstState = New List(Of KeyValuePair(Of Reflection.FieldInfo, Object))
+            For Each Type As Type In Program.GetTypes().Where(Function(t) Not t.ContainsGenericParameters AndAlso Not t.FullName.StartsWith("Norvovia.My."))
+                For Each Field In Type.GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic)
+                    If Not Field.IsLiteral AndAlso Not Field.IsInitOnly Then FirstState.Add(New KeyValuePair(Of Reflection.FieldInfo, Object)(Field, Field.GetValue(Nothing)))
+                Next
+            Next
+        Else
+            For Each Saved In FirstState
+                Saved.Key.SetValue(Nothing, Saved.Value)
+            Next
+        End If
+    End Sub
+
     Private Shared Function IsRegistrationPrompt(Prompt As FormMsgBox) As Boolean
         Return Prompt.TextBoxMsg.Text.StartsWith(Split(ModuleGeneral.DataRowLanguageTexts("MsgBox12").ToString, "#")(0))
     End Function
@@ -126,10 +149,10 @@ Public Class Launcher
     ''' <summary>Handles the dialog on top: the next queued answer, or an unexpected message is noted and closed.</summary>
     Private Shared Sub AnswerDialog()
         Dim Dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
-        If Dialog Is Nothing Then Exit Sub
+        If Dialog Is Nothing OrElse (TypeOf Dialog Is FormMsgBox AndAlso IsRegistrationPrompt(Dialog)) Then Exit Sub
         If Answers.Count > 0 Then
             Answers.Dequeue()(Dialog)
-        ElseIf TypeOf Dialog Is FormMsgBox AndAlso Not IsRegistrationPrompt(Dialog) Then
+        ElseIf TypeOf Dialog Is FormMsgBox Then
             Unexpected = CType(Dialog, FormMsgBox).TextBoxMsg.Text
             CType(Dialog, FormMsgBox).ButtonDefault.PerformClick()
         End If

@@ -40,4 +40,32 @@ Public Module Tiles
         Return New XElement("ITEM", New XAttribute("title", Title), New XAttribute("path", Path), New XAttribute("par", ""), New XAttribute("runin", ""), Children)
     End Function
 
+    ''' <summary>Lays a datos.xml with these items (and the theme images) before the start, as an earlier session left it.</summary>
+    Public Sub Prepare(ParamArray Items As XElement())
+        Directory.CreateDirectory(Path.Combine(Launcher.DataFolder, "imgs"))
+        Directory.CreateDirectory(Path.Combine(Launcher.DataFolder, "themes"))
+        For Each Image As String In Directory.GetFiles(Path.Combine(Launcher.ProgramFolder, "Data")).Where(Function(f) Not f.EndsWith(".xml") AndAlso Not f.EndsWith(".txt"))
+            File.Copy(Image, Path.Combine(Launcher.DataFolder, "themes", Path.GetFileName(Image)))
+        Next
+        Call New XDocument(New XElement("ROOT", Items)).Save(Path.Combine(Launcher.DataFolder, "datos.xml"))
+    End Sub
+
+    Public Function SavedItems() As XElement
+        Return XDocument.Load(Path.Combine(Launcher.DataFolder, "datos.xml")).Root
+    End Function
+
+    Public Function SavedItem(Title As String) As XElement
+        Return SavedItems().Descendants("ITEM").FirstOrDefault(Function(i) i.Attribute("title").Value = Title)
+    End Function
+
+    Public Sub Raise(Target As Control, OnEvent As String, Args As EventArgs)
+        Dim Method = Target.GetType().GetMethod(OnEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
+        Method.Invoke(Target, {Args})
+    End Sub
+
+    ''' <summary>A left click as the framework raises it (MouseClick, and Click for a button).</summary>
+    Public Sub ClickOn(Target As Control)
+        Raise(Target, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+    End Sub
+
 End Module
