@@ -28,11 +28,16 @@ Public Module Tiles
         Return ShownNav().First(Function(t) TagOf(t).name = Title)
     End Function
 
-    ''' <summary>Moves the pointer onto a tile as a user does, and lets the hover timers run.</summary>
+    ''' <summary>The pointer enters a tile, and the hover timers run.</summary>
     Public Sub Hover(Tile As _Button)
-        Cursor.Position = Tile.PointToScreen(New Point(Tile.Width \ 2, Tile.Height \ 2))
-        Launcher.Main._Button_MouseEnter(Tile, EventArgs.Empty)
+        Raise(Tile, "OnMouseEnter", EventArgs.Empty)
         Launcher.Pump(Function() False, 1)
+    End Sub
+
+    ''' <summary>Hovers a tile until its control panel (modify, delete, add ...) shows on it.</summary>
+    Public Sub HoverForControls(Tile As _Button)
+        Hover(Tile)
+        Assert.True(Launcher.Pump(Function() FormMain.ControlToShowInButton IsNot Nothing AndAlso FormMain.ControlToShowInButton.Visible AndAlso FormMain.ControlToShowInButton.Parent Is Tile, 5), "no controls on " & Tile.Text)
     End Sub
 
     ''' <summary>A datos.xml menu tree for tests: titles nested as given, leaves with a path are programs.</summary>
@@ -67,5 +72,37 @@ Public Module Tiles
     Public Sub ClickOn(Target As Control)
         Raise(Target, "OnMouseClick", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
     End Sub
+
+    ''' <summary>Answers the next file picker: opens the folder, then picks these files in it.</summary>
+    Public Sub PickFiles(Folder As String, ParamArray Names As String())
+        Launcher.Answers.Enqueue(Sub(Picker)
+                                     Dim FileName = Picker.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
+                                     Dim Open = Picker.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open")
+                                     FileName.Text = Folder
+                                     Open.PerformClick()
+                                     Application.DoEvents()
+                                     FileName.Text = String.Join(" ", Names.Select(Function(n) ChrW(34) & n & ChrW(34)))
+                                     Open.PerformClick()
+                                 End Sub)
+    End Sub
+
+    ''' <summary>A click on a button of the window (behind the licence prompt, so PerformClick would not reach it).</summary>
+    Public Sub Press(Target As Button)
+        Raise(Target, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Answers the next dialog with the button of this text.</summary>
+    Public Sub Press(Text As String)
+        Launcher.Answers.Enqueue(Sub(Dialog) Dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = Text).PerformClick())
+    End Sub
+
+    <Runtime.CompilerServices.Extension> Public Function WithIndex(Element As XElement, Index As Integer) As XElement
+        Element.SetAttributeValue("index", Index)
+        Return Element
+    End Function
+
+    <Runtime.CompilerServices.Extension> Public Function NullIfEmpty(Text As String) As String
+        Return If(Text = "", Nothing, Text)
+    End Function
 
 End Module

@@ -1,0 +1,167 @@
+Imports Norvovia
+
+''' <summary>J6 to J14: adding, editing and deleting tiles and menus.</summary>
+Public Class EditTests
+
+    Private Shared Function Tree() As XElement()
+        Return {Item("Tools", "", Item("Editor", "/bin/true")), Item("Notes", "/etc/hostname"), Item("Docs", "/etc/hosts")}
+    End Function
+
+    Private Shared Function EmptyNavSlot() As _Button
+        Dim Filler = ShownNav().First(Function(t) TagOf(t).BtnType = ModuleGeneral.BtnType.BtnFillerNav)
+        HoverForControls(Filler)
+        Return Filler
+    End Function
+
+    Private Shared Function EmptyMenuSlot() As _Button
+        Dim Filler = Shown(Launcher.Main.SplitContainerCenter.Panel2).First(Function(t) TagOf(t).BtnType = ModuleGeneral.BtnType.BtnFiller)
+        HoverForControls(Filler)
+        Return Filler
+    End Function
+
+    Private Shared Function TempFolder(Name As String) As String
+        Dim Folder = Path.Combine(Path.GetTempPath(), "norvovia-" & Guid.NewGuid().ToString("N"), Name)
+        Directory.CreateDirectory(Folder)
+        Return Folder
+    End Function
+
+    <Fact> Public Sub AddButtonAddsThePickedFilesInTheBackground()
+        Dim Folder = TempFolder("pick")
+        Using Wide As New Bitmap(400, 100), Square As New Bitmap(100, 100)
+            Wide.Save(Path.Combine(Folder, "wide.png"), Imaging.ImageFormat.Png)
+            Square.Save(Path.Combine(Folder, "square.png"), Imaging.ImageFormat.Png)
+        End Using
+        File.WriteAllText(Path.Combine(Folder, "readme.txt"), "text")
+        Launcher.Run(Sub()
+                         Dim Slot = EmptyNavSlot()
+                         PickFiles(Folder, "square.png", "readme.txt", "wide.png")
+                         ClickOn(Slot)
+                         Dim BarSeen As Boolean = False
+                         Assert.True(Launcher.Pump(Function()
+                                                       BarSeen = BarSeen OrElse Launcher.Main.ButtonStop.Visible
+                                                       Return Not Launcher.Main.BackgroundWorkerAddFiles.IsBusy AndAlso SavedItem("WIDE") IsNot Nothing
+                                                   End Function, 20))
+                         Assert.True(BarSeen)
+                         Assert.Equal(Path.Combine(Folder, "readme.txt"), SavedItem("README").Attribute("path").Value)
+                         Assert.Equal(Folder, SavedItem("README").Attribute("runin").Value)
+                         Assert.Null(SavedItem("README").Attribute("imglarge"))
+                         For Each Picture In {"SQUARE", "WIDE"}
+                             Dim Stored = Path.Combine(Launcher.DataFolder, "imgs", SavedItem(Picture).Attribute("imglarge").Value)
+                             Assert.True(File.Exists(Stored), Stored)
+                         Next
+                         Assert.Equal("true", SavedItem("WIDE").Attribute("doublesize").Value.ToLower())
+                         Assert.Equal("false", SavedItem("SQUARE").Attribute("doublesize").Value.ToLower())
+                         Assert.Equal(2 * ModuleGeneral.ButtonNavWidth + ModuleGeneral.ButtonMargin, NavTile("WIDE").Width)
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub WwwButtonAddsAWebAddress()
+        Launcher.Run(Sub()
+                         EmptyNavSlot()
+                         Launcher.Answers.Enqueue(Sub(f)
+                                                      CType(f, FormWWW).TextBoxURL.Text = "www.example.org"
+                                                      CType(f, FormWWW).ButtonClose.PerformClick()
+                                                  End Sub)
+                         Press(Launcher.Main.ButtonWWW)
+                         Assert.Equal("http://www.example.org", SavedItem("example").Attribute("path").Value)
+                         Assert.NotNull(NavTile("example"))
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub FolderButtonAddsThePickedFolder()
+        Dim Folder = TempFolder("Projects")
+        Launcher.Run(Sub()
+                         EmptyNavSlot()
+                         ModuleGeneral.FolderSelectedPath = Folder
+                         Press("OK")
+                         ClickOn(Launcher.Main.ButtonFolder)
+                         Assert.Equal(Folder, SavedItem("Projects").Attribute("path").Value)
+                         Assert.NotNull(NavTile("Projects"))
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub EmptyMenuSlotAddsAMenu()
+        Launcher.Run(Sub()
+                         Dim Slot = EmptyMenuSlot()
+                         Launcher.Answers.Enqueue(Sub(f)
+                                                      CType(f, FormAddMenu).TextBoxFolderName.Text = "Games"
+                                                      CType(f, FormAddMenu).ButtonClose.PerformClick()
+                                                  End Sub)
+                         ClickOn(Slot)
+                         Assert.Equal("", SavedItem("Games").Attribute("path").Value)
+                         Assert.NotNull(MenuTile("Games"))
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub ModifyEditsATile()
+        Launcher.Run(Sub()
+                         HoverForControls(NavTile("Notes"))
+                         Launcher.Answers.Enqueue(Sub(f)
+                                                      Dim Editor As FormModify = f
+                                                      Editor.TextBoxName.Text = "Host"
+                                                      Editor.TextBoxPar.Text = "-n"
+                                                      Editor.TextBoxDir.Text = "/etc"
+                                                      Editor.CheckBoxTextBold.Checked = True
+                                                      Editor.ButtonClose.PerformClick()
+                                                  End Sub)
+                         Press(Launcher.Main.ButtonMod)
+                         Dim Saved = SavedItem("Host")
+                         Assert.Equal({"/etc/hostname", "-n", "/etc", "true"}, {"path", "par", "runin", "title_bold"}.Select(Function(a) Saved.Attribute(a).Value))
+                         Assert.Equal("Host", NavTile("Host").Text)
+                         Assert.True(NavTile("Host").Font.Bold)
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub ModifyMenuRenamesAMenu()
+        Launcher.Run(Sub()
+                         HoverForControls(MenuTile("Tools"))
+                         Launcher.Answers.Enqueue(Sub(f)
+                                                      CType(f, FormModifyMenu).TextBoxName.Text = "Utilities"
+                                                      CType(f, FormModifyMenu).ButtonClose.PerformClick()
+                                                  End Sub)
+                         ClickOn(Launcher.Main.ButtonModMenu)
+                         Assert.NotNull(SavedItem("Utilities").Element("ITEM"))
+                         Assert.Equal("Utilities", MenuTile("Utilities").Text)
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub DeleteRemovesATileAfterConfirmation()
+        Launcher.Run(Sub()
+                         HoverForControls(NavTile("Docs"))
+                         Launcher.Reply(False)
+                         Press(Launcher.Main.ButtonDel)
+                         Assert.NotNull(SavedItem("Docs"))
+                         HoverForControls(NavTile("Docs"))
+                         Launcher.Reply(True)
+                         Press(Launcher.Main.ButtonDel)
+                         Assert.Null(SavedItem("Docs"))
+                         Assert.DoesNotContain(ShownNav(), Function(t) TagOf(t).name = "Docs")
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub DeleteMenuRemovesTheMenuAndItsContent()
+        Launcher.Run(Sub()
+                         HoverForControls(MenuTile("Tools"))
+                         Dim Navs = Launcher.Main.SplitContainerCenter.Panel1.Controls.Count
+                         Launcher.Reply(True)
+                         ClickOn(Launcher.Main.ButtonDelMenu)
+                         Assert.Null(SavedItem("Tools"))
+                         Assert.Null(SavedItem("Editor"))
+                         Assert.DoesNotContain(Shown(Launcher.Main.SplitContainerCenter.Panel2), Function(t) TagOf(t).name = "Tools")
+                         Assert.True(Launcher.Main.SplitContainerCenter.Panel1.Controls.Count < Navs)
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
+    <Fact> Public Sub ClosingAMenuGapShiftsTheFollowingMenusLeft()
+        Launcher.Run(Sub()
+                         Dim Gap = Shown(Launcher.Main.SplitContainerCenter.Panel2).First(Function(t) TagOf(t).index = 3)
+                         Assert.Equal(ModuleGeneral.BtnType.BtnFiller, TagOf(Gap).BtnType)
+                         HoverForControls(Gap)
+                         Press(Launcher.Main.ButtonDelMenuFiller)
+                         Assert.Equal("3", SavedItem("B").Attribute("index").Value)
+                         Assert.Equal("4", SavedItem("C").Attribute("index").Value)
+                         Assert.Equal(3, TagOf(MenuTile("B")).index)
+                     End Sub, Sub() Prepare(Item("A", "").WithIndex(2), Item("B", "").WithIndex(4), Item("C", "").WithIndex(5)))
+    End Sub
+
+End Class
