@@ -58,9 +58,9 @@ Public Class EditTests
     <Fact> Public Sub WwwButtonAddsAWebAddress()
         Launcher.Run(Sub()
                          EmptyNavSlot()
-                         Launcher.Answers.Enqueue(Sub(f)
-                                                      CType(f, FormWWW).TextBoxURL.Text = "www.example.org"
-                                                      CType(f, FormWWW).ButtonClose.PerformClick()
+                         Launcher.Answer(Of FormWWW)(Sub(f)
+                                                      f.TextBoxURL.Text = "www.example.org"
+                                                      f.ButtonClose.PerformClick()
                                                   End Sub)
                          Press(Launcher.Main.ButtonWWW)
                          Assert.Equal("http://www.example.org", SavedItem("example").Attribute("path").Value)
@@ -83,9 +83,9 @@ Public Class EditTests
     <Fact> Public Sub EmptyMenuSlotAddsAMenu()
         Launcher.Run(Sub()
                          Dim Slot = EmptyMenuSlot()
-                         Launcher.Answers.Enqueue(Sub(f)
-                                                      CType(f, FormAddMenu).TextBoxFolderName.Text = "Games"
-                                                      CType(f, FormAddMenu).ButtonClose.PerformClick()
+                         Launcher.Answer(Of FormAddMenu)(Sub(f)
+                                                      f.TextBoxFolderName.Text = "Games"
+                                                      f.ButtonClose.PerformClick()
                                                   End Sub)
                          ClickOn(Slot)
                          Assert.Equal("", SavedItem("Games").Attribute("path").Value)
@@ -96,8 +96,7 @@ Public Class EditTests
     <Fact> Public Sub ModifyEditsATile()
         Launcher.Run(Sub()
                          HoverForControls(NavTile("Notes"))
-                         Launcher.Answers.Enqueue(Sub(f)
-                                                      Dim Editor As FormModify = f
+                         Launcher.Answer(Of FormModify)(Sub(Editor)
                                                       Editor.TextBoxName.Text = "Host"
                                                       Editor.TextBoxPar.Text = "-n"
                                                       Editor.TextBoxDir.Text = "/etc"
@@ -112,12 +111,41 @@ Public Class EditTests
                      End Sub, Sub() Prepare(Tree()))
     End Sub
 
+    <Fact> Public Sub ModifyPicksAProgramAndAPictureAndCancelKeepsTheTile()
+        Dim Folder = TempFolder("apps")
+        File.WriteAllText(Path.Combine(Folder, "tool.sh"), "exit 0")
+        Using Picture As New Bitmap(300, 200)
+            Picture.Save(Path.Combine(Folder, "pic.png"), Imaging.ImageFormat.Png)
+        End Using
+        Launcher.Run(Sub()
+                         HoverForControls(NavTile("Docs"))
+                         Launcher.Answer(Of FormModify)(Sub(f) f.ButtonAnular.PerformClick())
+                         Press(Launcher.Main.ButtonMod)
+                         Assert.Equal("/etc/hosts", SavedItem("Docs").Attribute("path").Value)
+                         HoverForControls(NavTile("Notes"))
+                         Launcher.Answer(Of FormModify)(Sub(Editor)
+                                                      Editor.TextBoxName.Text = ""
+                                                      PickFiles(Folder, "tool.sh")
+                                                      Editor.ButtonGetPath.PerformClick()
+                                                      PickFiles(Folder, "pic.png")
+                                                      Editor.ButtonGetImgLarge.PerformClick()
+                                                      Editor.ButtonClose.PerformClick()
+                                                  End Sub)
+                         Press(Launcher.Main.ButtonMod)
+                         Dim Saved = SavedItem("TOOL")
+                         Assert.Equal(Path.Combine(Folder, "tool.sh"), Saved.Attribute("path").Value)
+                         Assert.Equal(Folder, Saved.Attribute("runin").Value)
+                         Assert.True(File.Exists(Path.Combine(Launcher.DataFolder, "imgs", Saved.Attribute("imglarge").Value)))
+                         Assert.Equal(ModuleGeneral.ButtonNavWidth, Image.FromFile(Path.Combine(Launcher.DataFolder, "imgs", Saved.Attribute("imglarge").Value)).Width)
+                     End Sub, Sub() Prepare(Tree()))
+    End Sub
+
     <Fact> Public Sub ModifyMenuRenamesAMenu()
         Launcher.Run(Sub()
                          HoverForControls(MenuTile("Tools"))
-                         Launcher.Answers.Enqueue(Sub(f)
-                                                      CType(f, FormModifyMenu).TextBoxName.Text = "Utilities"
-                                                      CType(f, FormModifyMenu).ButtonClose.PerformClick()
+                         Launcher.Answer(Of FormModifyMenu)(Sub(f)
+                                                      f.TextBoxName.Text = "Utilities"
+                                                      f.ButtonClose.PerformClick()
                                                   End Sub)
                          ClickOn(Launcher.Main.ButtonModMenu)
                          Assert.NotNull(SavedItem("Utilities").Element("ITEM"))

@@ -12,9 +12,11 @@ Imports Norvovia
 Public Class Launcher
 
     Private Shared ReadOnly Work As New BlockingCollection(Of Action)()
-    ''' <summary>Answers for the dialogs the job opens, in the order they show.</summary>
-    Public Shared ReadOnly Answers As New Queue(Of Action(Of Form))()
+    ''' <summary>Answers for the dialogs the job opens: each goes to the first dialog it fits.</summary>
+    Private Shared ReadOnly Answers As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))()
+    Private Shared Deadline As Date
     Private Shared Unexpected As String
+    Private Shared Answering As Boolean
     Private Shared FirstState As List(Of KeyValuePair(Of Reflection.FieldInfo, Object))
 
     Shared Sub New()
@@ -78,6 +80,7 @@ Public Class Launcher
                        Environment.CurrentDirectory = ProgramFolder
                        FreshProcess()
                        Unexpected = Nothing
+                       Deadline = Now.AddSeconds(100)
                        Dim JobFailure As ExceptionDispatchInfo = Nothing
                        Dim JobDone As Boolean = False
                        Dim Registration As New System.Windows.Forms.Timer() With {.Interval = 100}
@@ -86,7 +89,7 @@ Public Class Launcher
                        AddHandler Registration.Tick,
                            Sub()
                                Dim Prompt As FormMsgBox = FormMain.frmMsg
-                               If Prompt Is Nothing OrElse Not Prompt.Visible OrElse Answers.Count > 0 Then Exit Sub
+                               If Prompt Is Nothing OrElse Not Prompt.Visible OrElse Answers.Any() Then Exit Sub
                                If Not IsRegistrationPrompt(Prompt) Then Exit Sub
                                Registration.Stop()
                                If licence IsNot Nothing Then
@@ -100,6 +103,8 @@ Public Class Launcher
                                End Try
                                JobDone = True
                                Answers.Clear()
+                               ' A prompt that the job's end closed answers No, as the box does when closed.
+                               FormMain.frmMsgResult = MsgBoxResult.No
                                If Not Prompt.IsDisposed Then Prompt.ButtonAlternative.PerformClick()
                            End Sub
                        Registration.Start()
@@ -146,12 +151,41 @@ Public Class Launcher
         Return Prompt.TextBoxMsg.Text.StartsWith(Split(ModuleGeneral.DataRowLanguageTexts("MsgBox12").ToString, "#")(0))
     End Function
 
-    ''' <summary>Handles the dialog on top: the next queued answer, or an unexpected message is noted and closed.</summary>
+    Public Shared Sub Answer(Fits As Func(Of Form, Boolean), Action As Action(Of Form))
+        Answers.Add(New KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form))(Fits, Action))
+    End Sub
+
+    Public Shared Sub Answer(Of T As Form)(Action As Action(Of T))
+        Answer(Function(f) TypeOf f Is T, Sub(f) Action(CType(f, T)))
+    End Sub
+
+    ''' <summary>
+    ''' Handles the dialog on top with the first answer that fits it; an unexpected message is
+    ''' noted and closed. Past the deadline every window is closed, so a stuck test ends.
+    ''' </summary>
     Private Shared Sub AnswerDialog()
+        If Now > Deadline Then
+            Unexpected = "the test ran out of time"
+            For Each Open As Form In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
+                Open.Close()
+            Next
+            Exit Sub
+        End If
         Dim Dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
-        If Dialog Is Nothing OrElse (TypeOf Dialog Is FormMsgBox AndAlso IsRegistrationPrompt(Dialog)) Then Exit Sub
-        If Answers.Count > 0 Then
-            Answers.Dequeue()(Dialog)
+        If Dialog Is Nothing OrElse Answering OrElse (TypeOf Dialog Is FormMsgBox AndAlso IsRegistrationPrompt(Dialog)) Then Exit Sub
+        Dim Fitting = Answers.FirstOrDefault(Function(a) a.Key(Dialog))
+        If Fitting.Value IsNot Nothing Then
+            Answers.Remove(Fitting)
+            ' Posted, so that this tick ends first and the dialogs the answer opens get answered too.
+            Answering = True
+            Dialog.BeginInvoke(Sub()
+                                   Answering = False
+                                   Try
+                                       Fitting.Value.Invoke(Dialog)
+                                   Catch ex As Exception
+                                       Unexpected = "answer failed: " & ex.ToString()
+                                   End Try
+                               End Sub)
         ElseIf TypeOf Dialog Is FormMsgBox Then
             Unexpected = CType(Dialog, FormMsgBox).TextBoxMsg.Text
             CType(Dialog, FormMsgBox).ButtonDefault.PerformClick()
@@ -171,10 +205,7 @@ Public Class Launcher
 
     ''' <summary>Answers a FormMsgBox with its first (True) or second button.</summary>
     Public Shared Sub Reply(first As Boolean)
-        Answers.Enqueue(Sub(f)
-                            Dim Box As FormMsgBox = f
-                            If first Then Box.ButtonDefault.PerformClick() Else Box.ButtonAlternative.PerformClick()
-                        End Sub)
+        Answer(Of FormMsgBox)(Sub(Box) If first Then Box.ButtonDefault.PerformClick() Else Box.ButtonAlternative.PerformClick())
     End Sub
 
 End Class

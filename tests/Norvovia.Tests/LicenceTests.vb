@@ -4,17 +4,16 @@ Imports Norvovia
 Public Class LicenceTests
 
     Private Shared Sub Type(Text As String)
-        Launcher.Answers.Enqueue(Sub(f)
-                                     Dim Box As FormInputBox = f
+        Launcher.Answer(Of FormInputBox)(Sub(Box)
                                      Box.TextBoxInput.Text = Text
                                      Box.ButtonDefault.PerformClick()
                                  End Sub)
     End Sub
 
     Private Shared Sub Note(Messages As List(Of String))
-        Launcher.Answers.Enqueue(Sub(f)
-                                     Messages.Add(CType(f, FormMsgBox).TextBoxMsg.Text)
-                                     CType(f, FormMsgBox).ButtonDefault.PerformClick()
+        Launcher.Answer(Of FormMsgBox)(Sub(Box)
+                                     Messages.Add(Box.TextBoxMsg.Text)
+                                     Box.ButtonDefault.PerformClick()
                                  End Sub)
     End Sub
 
@@ -57,7 +56,6 @@ Public Class LicenceTests
 
     <Fact> Public Sub StoredKeyIsRefusedClearedAndReported()
         Dim Messages As New List(Of String)
-        Launcher.Answers.Clear()
         Note(Messages)
         Launcher.Run(Nothing, prepare:=Sub()
                                            Directory.CreateDirectory(Path.Combine(Launcher.DataFolder, "themes"))

@@ -75,7 +75,7 @@ Public Module Tiles
 
     ''' <summary>Answers the next file picker: opens the folder, then picks these files in it.</summary>
     Public Sub PickFiles(Folder As String, ParamArray Names As String())
-        Launcher.Answers.Enqueue(Sub(Picker)
+        Launcher.Answer(Function(f) f.Text = "Open" AndAlso Not TypeOf f Is FormMsgBox, Sub(Picker)
                                      Dim FileName = Picker.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                                      Dim Open = Picker.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open")
                                      FileName.Text = Folder
@@ -93,8 +93,12 @@ Public Module Tiles
 
     ''' <summary>Answers the next dialog with the button of this text.</summary>
     Public Sub Press(Text As String)
-        Launcher.Answers.Enqueue(Sub(Dialog) Dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = Text).PerformClick())
+        Launcher.Answer(Function(f) Buttons(f).Any(Function(b) b.Text = Text), Sub(Dialog) Buttons(Dialog).First(Function(b) b.Text = Text).PerformClick())
     End Sub
+
+    Private Function Buttons(Dialog As Control) As IEnumerable(Of Button)
+        Return Dialog.Controls.OfType(Of Button)().Concat(Dialog.Controls.Cast(Of Control)().SelectMany(Function(c) Buttons(c)))
+    End Function
 
     <Runtime.CompilerServices.Extension> Public Function WithIndex(Element As XElement, Index As Integer) As XElement
         Element.SetAttributeValue("index", Index)
