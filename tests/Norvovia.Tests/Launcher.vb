@@ -116,10 +116,19 @@ Public Class Launcher
                        Finally
                            Registration.Stop()
                            Dialogs.Stop()
+                           Window.NotifyIconGomi.Visible = False
                            Window.Dispose()
                            For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                Open.Dispose()
                            Next
+                           ' Code that runs on after the program's exit makes a new default FormMain; a
+                           ' process would end instead.
+                           Dim Forms As Object = Global.Norvovia.My.MyProject.Forms
+                           Dim Late = CType(Forms.GetType().GetField("m_FormMain", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(Forms), FormMain)
+                           If Late IsNot Nothing AndAlso Late IsNot Window Then
+                               Late.NotifyIconGomi.Visible = False
+                               Late.Dispose()
+                           End If
                            Application.DoEvents()
                        End Try
                        If JobFailure IsNot Nothing Then JobFailure.Throw()
