@@ -24,8 +24,7 @@ fi
 if [ -z "${NORVOVIA_SMTP_HOST:-}" ]; then
   export NORVOVIA_SMTP_HOST=127.0.0.1 NORVOVIA_SMTP_PORT=8025
   if ! listening 8025; then
-    mkdir -p "$host/mail"
-    python3 -m aiosmtpd -n -c aiosmtpd.handlers.Mailbox "$host/mail" -l 127.0.0.1:8025 >/dev/null 2>&1 &
+    /usr/bin/python3 -m aiosmtpd -n -c aiosmtpd.handlers.Mailbox "$host/mail" -l 127.0.0.1:8025 >/dev/null 2>&1 &
   fi
 fi
 [ -d "$host/registry" ] || cp -r "$top/stubs/registry" "$host/registry"

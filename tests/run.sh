@@ -16,8 +16,7 @@ if [ -z "${DISPLAY:-}" ]; then
   sleep 1
 fi
 mono "$work/licence/LicenceServer.exe" 8731 >"$work/licence.log" 2>&1 & pids+=($!)
-mkdir -p "$work/mail"
-python3 -m aiosmtpd -n -c aiosmtpd.handlers.Mailbox "$work/mail" -l 127.0.0.1:8025 >/dev/null 2>&1 & pids+=($!)
+/usr/bin/python3 -m aiosmtpd -n -c aiosmtpd.handlers.Mailbox "$work/mail" -l 127.0.0.1:8025 >/dev/null 2>&1 & pids+=($!)
 cp -r "$top/stubs/registry" "$work/registry"
 mkdir -p "$work/home"
 sleep 2

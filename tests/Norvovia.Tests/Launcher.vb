@@ -111,9 +111,14 @@ Public Class Launcher
                        Dialogs.Start()
                        Dim Window As FormMain = Main
                        Try
-                           Window.Show()
+                           Try
+                               Window.Show()
+                           Catch Ended As ObjectDisposedException When Window.IsDisposed
+                               ' Application.Exit during Load disposes the window before Mono shows it.
+                           End Try
                            If Not Pump(Function() Window.IsDisposed OrElse Application.OpenForms.Count = 0, 120) Then Throw New TimeoutException("the program did not end")
                        Finally
+                           Answers.Clear()
                            Registration.Stop()
                            Dialogs.Stop()
                            Window.NotifyIconGomi.Visible = False
@@ -129,6 +134,12 @@ Public Class Launcher
                                Late.NotifyIconGomi.Visible = False
                                Late.Dispose()
                            End If
+                           ' An Application.Exit that no message loop took (one made during Load) would end the
+                           ' next start's first dialog at once: a short modal loop takes it.
+                           Using Drain As New Form() With {.Opacity = 0, .ShowInTaskbar = False, .FormBorderStyle = FormBorderStyle.None}
+                               AddHandler Drain.Shown, Sub() Drain.BeginInvoke(Sub() Drain.Close())
+                               Drain.ShowDialog()
+                           End Using
                            Application.DoEvents()
                        End Try
                        If JobFailure IsNot Nothing Then JobFailure.Throw()

@@ -105,6 +105,11 @@ Public Module Tiles
         Return Element
     End Function
 
+    <Runtime.CompilerServices.Extension> Public Function WithImage(Element As XElement, Name As String) As XElement
+        Element.SetAttributeValue("imglarge", Name)
+        Return Element
+    End Function
+
     <Runtime.CompilerServices.Extension> Public Function NullIfEmpty(Text As String) As String
         Return If(Text = "", Nothing, Text)
     End Function
