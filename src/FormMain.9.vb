@@ -352,7 +352,7 @@ Partial Public Class FormMain
             If IsNothing(ProgXMLwatcher) Then
                 ProgXMLwatcher = New FileSystemWatcher()
                 ProgXMLwatcher.EnableRaisingEvents = False
-                ProgXMLwatcher.Path = MyDocuments + "\Norvovia\"
+                ProgXMLwatcher.Path = (MyDocuments + "\Norvovia\").Replace("\"c, IO.Path.DirectorySeparatorChar)
                 ProgXMLwatcher.NotifyFilter = NotifyFilters.LastAccess
                 ProgXMLwatcher.Filter = "doublerun.txt"
                 AddHandler ProgXMLwatcher.Changed, AddressOf ProgXMLwatcherOnChanged
