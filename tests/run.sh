@@ -26,11 +26,23 @@ export HOME="$work/home" MONO_IOMAP=all MONO_REGISTRY_PATH="$work/registry"
 export NORVOVIA_URLROOT=http://127.0.0.1:8731 NORVOVIA_SMTP_HOST=127.0.0.1 NORVOVIA_SMTP_PORT=8025
 export NORVOVIA_MAILDIR="$work/mail"
 status=0
-mono --debug "$runner/xunit.console.exe" "$top/tests/Norvovia.Tests/bin/Debug/Norvovia.Tests.dll" \
-  -parallel none -noshadow -noappdomain -xml "$work/results.xml" "$@" || status=$?
-python3 - "$work/results.xml" <<'PY'
+dll="$top/tests/Norvovia.Tests/bin/Debug/Norvovia.Tests.dll"
+run() { mono --debug "$runner/xunit.console.exe" "$dll" -parallel none -noshadow -noappdomain "$@" || status=$?; }
+if [ $# -gt 0 ]; then
+  run -xml "$work/results-0.xml" "$@"
+else
+  # One process a test: each test starts the program, and each start of it is a new process.
+  for file in "$top"/tests/Norvovia.Tests/*Tests.vb; do
+    class=$(sed -n 's/^Public Class \([A-Za-z]*\).*/\1/p' "$file")
+    for method in $(sed -n 's/.*<Fact> Public Sub \([A-Za-z0-9_]*\).*/\1/p' "$file"); do
+      run -xml "$work/results-$class-$method.xml" -method "Norvovia.Tests.$class.$method"
+    done
+  done
+fi
+python3 - "$work"/results-*.xml <<'PY'
 import sys, xml.etree.ElementTree as ET
-a = ET.parse(sys.argv[1]).getroot().find('assembly')
-print(f"{a.get('passed')} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed, {a.get('skipped')} skipped")
+runs = [ET.parse(f).getroot().find('assembly') for f in sys.argv[1:]]
+count = lambda key: sum(int(a.get(key, 0)) for a in runs)
+print(f"{count('passed')} passed, {count('failed') + count('errors')} failed, {count('skipped')} skipped")
 PY
 exit $status

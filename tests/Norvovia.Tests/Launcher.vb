@@ -83,6 +83,7 @@ Public Class Launcher
                        Deadline = Now.AddSeconds(100)
                        Dim JobFailure As ExceptionDispatchInfo = Nothing
                        Dim JobDone As Boolean = False
+                       Dim Window As FormMain = Main
                        Dim Registration As New System.Windows.Forms.Timer() With {.Interval = 100}
                        Dim Dialogs As New System.Windows.Forms.Timer() With {.Interval = 100}
                        AddHandler Dialogs.Tick, Sub() AnswerDialog()
@@ -102,6 +103,9 @@ Public Class Launcher
                                    JobFailure = ExceptionDispatchInfo.Capture(ex)
                                End Try
                                JobDone = True
+                               For Each Strip In Window.SplitContainerCenter.Panel1.Controls.OfType(Of _PanelContainer)().Concat(Window.SplitContainerCenter.Panel2.Controls.OfType(Of _PanelContainer)())
+                                   Strip.PanelScrollTimer.Stop()
+                               Next
                                Answers.Clear()
                                ' A prompt that the job's end closed answers No, as the box does when closed.
                                FormMain.frmMsgResult = MsgBoxResult.No
@@ -109,7 +113,6 @@ Public Class Launcher
                            End Sub
                        Registration.Start()
                        Dialogs.Start()
-                       Dim Window As FormMain = Main
                        Try
                            Try
                                Window.Show()
@@ -121,6 +124,8 @@ Public Class Launcher
                            Answers.Clear()
                            Registration.Stop()
                            Dialogs.Stop()
+                           ' What a process would end with it: its workers' last reports and its shared timers.
+                           Pump(Function() Not Window.BackgroundWorkerHandShake.IsBusy AndAlso Not Window.BackgroundWorkerAddFiles.IsBusy, 20)
                            Window.NotifyIconGomi.Visible = False
                            Window.Dispose()
                            For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()

@@ -76,6 +76,9 @@ Public Class WindowTests
                                            Box.CheckBoxInformEllavia.Checked = True
                                            Box.ButtonDefault.PerformClick()
                                        End Sub)
+        ' The load goes on after the error and may report what it could not build.
+        Launcher.Reply(True)
+        Launcher.Reply(True)
         Launcher.Run(Nothing, Sub()
                                   Prepare()
                                   File.WriteAllText(Path.Combine(Launcher.DataFolder, "themes", "themes.xml"), "<Themes><Theme>")
