@@ -82,7 +82,6 @@ Public Class Launcher
                        Unexpected = Nothing
                        Deadline = Now.AddSeconds(100)
                        Dim JobFailure As ExceptionDispatchInfo = Nothing
-                       Dim JobDone As Boolean = False
                        Dim Window As FormMain = Main
                        Dim Registration As New System.Windows.Forms.Timer() With {.Interval = 100}
                        Dim Dialogs As New System.Windows.Forms.Timer() With {.Interval = 100}
@@ -102,7 +101,6 @@ Public Class Launcher
                                Catch ex As Exception
                                    JobFailure = ExceptionDispatchInfo.Capture(ex)
                                End Try
-                               JobDone = True
                                For Each Strip In Window.SplitContainerCenter.Panel1.Controls.OfType(Of _PanelContainer)().Concat(Window.SplitContainerCenter.Panel2.Controls.OfType(Of _PanelContainer)())
                                    Strip.PanelScrollTimer.Stop()
                                Next
@@ -219,9 +217,9 @@ Public Class Launcher
 
     ''' <summary>Lets the program work (timers, workers, dialogs) until done holds or the seconds pass.</summary>
     Public Shared Function Pump(done As Func(Of Boolean), Optional seconds As Integer = 10) As Boolean
-        Dim Deadline As Date = Now.AddSeconds(seconds)
+        Dim GiveUp As Date = Now.AddSeconds(seconds)
         Do Until done()
-            If Now > Deadline Then Return False
+            If Now > GiveUp Then Return False
             Application.DoEvents()
             Thread.Sleep(10)
         Loop
