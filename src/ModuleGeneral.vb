@@ -2112,7 +2112,7 @@ Public Module ModuleGeneral
         System.IO.File.Copy(MyDocuments + "\Norvovia\datos2.xml", MyDocuments + "\Norvovia\datos.xml", True)
 
         CloseMeWhenReStarting = True
-        ButtonClickedTag.path = Environment.CurrentDirectory + "\Zenvirio 8.exe"
+        ButtonClickedTag.path = Environment.CurrentDirectory + IO.Path.DirectorySeparatorChar + "Zenvirio 8.exe"
         ButtonClickedTag.runin = ""
         ButtonClickedTag.par = ""
 

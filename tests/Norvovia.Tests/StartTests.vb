@@ -17,12 +17,13 @@ Public Class StartTests
                      End Sub)
     End Sub
 
-    ''' <summary>The program's processes on this machine, as the README's start runs them.</summary>
-    Private Shared Function ProgramProcesses() As List(Of Integer)
+    ''' <summary>The program's processes on this machine, as the README's start runs them, that have
+    ''' loaded the given file.</summary>
+    Private Shared Function ProgramProcesses(Optional Loaded As String = "") As List(Of Integer)
         Dim Found As New List(Of Integer)
         For Each Folder In Directory.GetDirectories("/proc").Where(Function(d) IsNumeric(Path.GetFileName(d)))
             Try
-                If File.ReadAllText(Path.Combine(Folder, "cmdline")).Contains("Zenvirio 8.exe") Then Found.Add(CInt(Path.GetFileName(Folder)))
+                If File.ReadAllText(Path.Combine(Folder, "cmdline")).Contains("Zenvirio 8.exe") AndAlso File.ReadAllText(Path.Combine(Folder, "maps")).Contains(Loaded) Then Found.Add(CInt(Path.GetFileName(Folder)))
             Catch ex As IOException
             End Try
         Next
@@ -112,7 +113,8 @@ Public Class StartTests
             ' The failed load goes on to report what it could not build.
         End Try
         Assert.NotNull(SavedItem("Kept"))
-        Assert.True(SpinWait.SpinUntil(Function() ProgramProcesses().Except(Before).Any(), 20000))
+        ' The new process has come as far as building FormMain, which needs the progress bar beside the exe.
+        Assert.True(SpinWait.SpinUntil(Function() ProgramProcesses("MBGlassStyleProgressBar.dll").Except(Before).Any(), 20000))
         For Each Restarted In ProgramProcesses().Except(Before)
             Process.GetProcessById(Restarted).Kill()
         Next
