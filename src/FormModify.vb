@@ -120,7 +120,7 @@ Public Class FormModify
             If _ButtonToHandleXElement.Attribute("title_hide") IsNot Nothing Then
                 If _ButtonToHandleXElement.Attribute("title_hide").Value <> "" Then
                     ' The XML stores "hide" and the checkbox means "show", hence the Not.
-                    CheckBoxShowText.Checked = Not _ButtonToHandleXElement.Attribute("title_hide").Value
+                    CheckBoxShowText.Checked = Not CBool(_ButtonToHandleXElement.Attribute("title_hide").Value)
                 End If
             End If
 

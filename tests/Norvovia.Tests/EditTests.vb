@@ -101,14 +101,31 @@ Public Class EditTests
                                                       Editor.TextBoxPar.Text = "-n"
                                                       Editor.TextBoxDir.Text = "/etc"
                                                       Editor.CheckBoxTextBold.Checked = True
+                                                      Raise(Editor.CheckBoxShowText, "OnClick", EventArgs.Empty)
                                                       Editor.ButtonClose.PerformClick()
                                                   End Sub)
                          Press(Launcher.Main.ButtonMod)
                          Dim Saved = SavedItem("Host")
-                         Assert.Equal({"/etc/hostname", "-n", "/etc", "true"}, {"path", "par", "runin", "title_bold"}.Select(Function(a) Saved.Attribute(a).Value))
-                         Assert.Equal("Host", NavTile("Host").Text)
+                         Assert.Equal({"/etc/hostname", "-n", "/etc", "true", "true"}, {"path", "par", "runin", "title_bold", "title_hide"}.Select(Function(a) Saved.Attribute(a).Value.ToLower()))
+                         Assert.Equal("", NavTile("Host").Text)
                          Assert.True(NavTile("Host").Font.Bold)
-                     End Sub, Sub() Prepare(Tree()))
+                         ' The form opens again on what it saved.
+                         HoverForControls(NavTile("Host"))
+                         Launcher.Answer(Of FormModify)(Sub(Editor)
+                                                      Assert.False(Editor.CheckBoxShowText.Checked)
+                                                      Assert.Equal("#804020", ColorTranslator.ToHtml(Editor.BtnBackColor.BackColor))
+                                                      Assert.Equal(New Size(120, 90), Editor.ButtonGetImgLarge.Image.Size)
+                                                      Editor.ButtonAnular.PerformClick()
+                                                  End Sub)
+                         Press(Launcher.Main.ButtonMod)
+                     End Sub, Sub()
+                                  Dim Items = Tree()
+                                  Items(1).WithImage("notes.png").SetAttributeValue("backcolor", "#804020")
+                                  Prepare(Items)
+                                  Using Picture As New Bitmap(120, 90)
+                                      Picture.Save(Path.Combine(Launcher.DataFolder, "imgs", "notes.png"), Imaging.ImageFormat.Png)
+                                  End Using
+                              End Sub)
     End Sub
 
     <Fact> Public Sub ModifyPicksAProgramAndAPictureAndCancelKeepsTheTile()
