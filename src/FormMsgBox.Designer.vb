@@ -185,7 +185,7 @@ Partial Class FormMsgBox
         Me.Name = "FormMsgBox"
         Me.Padding = New System.Windows.Forms.Padding(4)
         Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Text = "ZENVIRIO"
         Me.Panel1.ResumeLayout(False)
         Me.Panel1.PerformLayout()

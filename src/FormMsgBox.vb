@@ -24,6 +24,13 @@ Public Class FormMsgBox
         End Try
     End Sub
 
+    Private Sub FormMsgBox_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        ' Without a window manager X sends no activation: raise it, so that ShowMsgBox's handler
+        ' orders the buttons, then focus the first of them, as the caller's DefaultButton asks.
+        If Not FocusInitialized Then OnActivated(EventArgs.Empty)
+        Panel1.SelectNextControl(Nothing, True, True, True, False)
+    End Sub
+
     Private Sub ButtonDefault_Click(sender As Object, e As EventArgs) Handles ButtonDefault.Click
         If FormMain.frmMsgBtnTypes = MsgBoxStyle.YesNo Then
             FormMain.frmMsgResult = MsgBoxResult.Yes

@@ -49,7 +49,12 @@ Public Class WindowTests
     <Fact> Public Sub CloseAsksThenKeepsASecurityCopyAndOnlyTheImagesInUse()
         Dim Images As String = Nothing
         Launcher.Run(Sub()
-                         Launcher.Reply(False)
+                         Cursor.Position = New Point(900, 600)
+                         Launcher.Answer(Of FormMsgBox)(Sub(Box)
+                                                            ' Above and to the left of the pointer; Return answers the focused No.
+                                                            Assert.Equal(New Point(900 - Box.Width, 600 - Box.Height), Box.Location)
+                                                            Box.PreProcessMessage(Message.Create(Box.Handle, &H100, New IntPtr(Keys.Return), IntPtr.Zero))
+                                                        End Sub)
                          Press(Launcher.Main.ButtonCerrar)
                          Assert.True(Launcher.Main.Visible)
                          Assert.False(File.Exists(Path.Combine(Launcher.DataFolder, "datos2.xml")))
