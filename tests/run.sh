@@ -11,7 +11,8 @@ dotnet build "$top/tests/Norvovia.Tests/Norvovia.Tests.vbproj" -nologo -v q
 dotnet build "$top/stubs/LicenceServer/LicenceServer.vbproj" -nologo -v q -o "$work/licence"
 
 if [ -z "${DISPLAY:-}" ]; then
-  Xvfb :77 -screen 0 1280x800x24 -nolisten tcp >/dev/null 2>&1 & pids+=($!)
+  # -noreset: a server that resets when its last client leaves drops the next one that connects.
+  Xvfb :77 -screen 0 1280x800x24 -nolisten tcp -noreset >/dev/null 2>&1 & pids+=($!)
   export DISPLAY=:77
   sleep 1
 fi

@@ -80,7 +80,9 @@ Public Module Tiles
                                      Dim Open = Picker.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open")
                                      FileName.Text = Folder
                                      Open.PerformClick()
-                                     Application.DoEvents()
+                                     ' As a user looks at the folder: the dialog makes the pictures' thumbnails on a
+                                     ' thread of its own, which fails when the dialog closes before it ends.
+                                     Launcher.Pump(Function() False, 1)
                                      FileName.Text = String.Join(" ", Names.Select(Function(n) ChrW(34) & n & ChrW(34)))
                                      Open.PerformClick()
                                  End Sub)
