@@ -37,7 +37,7 @@ Partial Public Class FormMain
             Me.WindowState = FormWindowState.Maximized
 
             ' Si Zenvirio ya está iniciado se sale de la ejecución
-            If NorvoviaAlreadyStarted() Then Application.Exit()
+            If NorvoviaAlreadyStarted() Then Application.Exit() : Exit Sub
             Me.Visible = True
             InitNotifyIcon()
 

@@ -27,6 +27,9 @@ Partial Public Class FormMain
     ''' </summary>
     Public Sub InitThemesApplyDefaults(ByVal FirstCall As Boolean)
         Try
+            For Each OldThemeButton As Control In FlowLayoutPanelThemes.Controls.Cast(Of Control).ToList()
+                OldThemeButton.Dispose()
+            Next
             FlowLayoutPanelThemes.Controls.Clear()
             LoadXMLThemes()
             ' tries to init the current with the default value
@@ -470,6 +473,7 @@ Partial Public Class FormMain
             ShowMsgBox("", ExceptXML.Message, MsgBoxStyle.Critical, "", False, False, False)
             System.Windows.Forms.Application.Exit()
         Catch ex As Exception
+            SplitContainerCenter.ResumeLayout()
             ShowError(DelayHideMenuTopAccelerate, "CreatePanelsAndButtons: " & ex.Message & vbNewLine & vbNewLine &
                      ex.StackTrace, True, True, False)
         End Try

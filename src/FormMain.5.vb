@@ -39,8 +39,8 @@ Partial Public Class FormMain
                 HomeButtonInMenu = BackTrackMenuButton
             End If
             If inXmlNode Is Nothing Then Exit Sub
-            ' Both arrays are sized from Nodes.Count. Every node is cast to XElement and its
-            ' "path" attribute is read before sorting.
+            ' Both arrays are sized from Nodes.Count. A node that is no element, or has no "path"
+            ' attribute, sorts as an item without a path.
             Dim myChildren(inXmlNode.Nodes.Count - 1) As System.Xml.Linq.XNode
             Dim myIndeX(inXmlNode.Nodes.Count - 1) As Integer
             Dim W As Integer = 0
@@ -52,7 +52,7 @@ Partial Public Class FormMain
             Dim NWithPathIndex As Integer = -100000
             For Each H_Child As System.Xml.Linq.XNode In inXmlNode.Nodes
                 myChildren(W) = H_Child
-                If CType(H_Child, XElement).Attribute("path").Value <> "" Then
+                If CStr(TryCast(H_Child, XElement)?.Attribute("path")) <> "" Then
                     If IsNothing(CType(H_Child, XElement).Attribute("index")) Then
                         myIndeX(W) = Zz
                         Zz += 1
@@ -60,7 +60,7 @@ Partial Public Class FormMain
                         myIndeX(W) = CType(CType(H_Child, XElement).Attribute("index"), Integer)
                     End If
                 Else
-                    If IsNothing(CType(H_Child, XElement).Attribute("index")) Then
+                    If IsNothing(TryCast(H_Child, XElement)?.Attribute("index")) Then
                         myIndeX(W) = NWithPathIndex
                         NWithPathIndex += 1
                     Else
@@ -383,7 +383,9 @@ Partial Public Class FormMain
             End Select
             ' The result is whatever the shared frmMsgResult holds when ShowDialog returns. The
             ' shared fields allow one box at a time.
+            Dim ShownMsg As FormMsgBox = frmMsg
             frmMsg.ShowDialog(Me)
+            ShownMsg.Dispose()
             frmMsg = Nothing
             Return frmMsgResult
         Catch ex As Exception

@@ -91,6 +91,8 @@ Partial Public Class FormMain
             ThreadRunning = True
         Catch ex As Exception
             ThreadError = True
+        Finally
+            Process1.Dispose()
         End Try
     End Sub
     Private Sub ButtonMin_Click(sender As System.Object, e As System.EventArgs) Handles ButtonMin.Click

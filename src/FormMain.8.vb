@@ -316,6 +316,7 @@ Partial Public Class FormMain
             End If
 
             Dim result As DialogResult = FolderBrowserDialog.ShowDialog()
+            FolderBrowserDialog.Dispose()
 
             If (result = DialogResult.OK) Then
 
@@ -565,13 +566,19 @@ Partial Public Class FormMain
                 ButtonIndexToDel = TagButtonToModify.index
 
                 'CLEAR BUTTON.GENERATED FILLER BUTTONS EVENTUALLY NESTED IN SUB MENUS
-                For Each ChildControl As Control In ButtonToHandle.Controls
+                For Each ChildControl As Control In ButtonToHandle.Controls.Cast(Of Control).ToList()
                     ' Child controls are moved onto the form before the button is removed, so
-                    ' nothing shown inside the button goes away with it. ControlToShowInButton is
+                    ' nothing shown inside the button goes away with it; the loop runs over a copy,
+                    ' as each move takes the control out of the collection. ControlToShowInButton is
                     ' cleared next because it may be one of them.
                     ChildControl.Parent = Me
                 Next
                 ControlToShowInButton = Nothing
+                ' The other tile controls may still sit, hidden, on a tile of the containers that
+                ' go next; they are taken back too, so they are not disposed with them.
+                For Each TileControl As Control In {PanelControl, PanelControlFiller, PanelControlFillerMenu, ButtonDrag}
+                    TileControl.Parent = Me
+                Next
 
                 If TagButtonToModify.Container_Navs_Name > 0 Then
                     ' The container is found by the name stored in Container_Navs_Name when the
@@ -590,6 +597,7 @@ Partial Public Class FormMain
                 ' menu.
                 TagButtonToModify.Xelement.Remove()
                 ParentPanel.Controls.Remove(ButtonToHandle)
+                ButtonToHandle.Dispose()
 
                 SaveXML()
 

@@ -453,7 +453,7 @@ Partial Public Class FormMain
             ' landing in the Catch below.
             MyAddFilesUsedData.ProgressBarStep = (100 / vChildFilesEnlace.Length)
 
-            MyProgressBar.Value = 0
+            MyProgressBar.Invoke(New MethodInvoker(Sub() MyProgressBar.Value = 0))
             For Each EnlaceImg As String In vChildFilesEnlace
                 SetObjectVisibility(MyProgressBar, True)
                 SetObjectVisibility(ButtonStop, True)
@@ -489,7 +489,7 @@ Partial Public Class FormMain
                 End If
                 ' ------
 
-                BackgroundWorkerAddFiles.ReportProgress((DelayHideMenuTop * progressIndex) / vChildFilesEnlace.Length, data)
+                BackgroundWorkerAddFiles.ReportProgress((100 * progressIndex) / vChildFilesEnlace.Length, data)
                 ' ------
 
 
@@ -512,9 +512,10 @@ Partial Public Class FormMain
 
 
         Catch ex As Exception
-            ' Failures end the loop; RunWorkerCompleted still runs and resets the busy flag and
-            ' the visibility changes.
+            ' Failures end the loop and reach RunWorkerCompleted as its error; it still resets the
+            ' busy flag and the visibility changes.
             BackgroundWorkerAddFiles.CancelAsync()
+            Throw
         End Try
     End Sub
 

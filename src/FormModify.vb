@@ -298,8 +298,9 @@ Public Class FormModify
             If openFileDialog1.ShowDialog() = DialogResult.OK Then
                 DefaultGetImageDir = Mid(openFileDialog1.FileName, 1, InStrRev(openFileDialog1.FileName, IO.Path.DirectorySeparatorChar) - 1)
                 HoraActual &= Mid(openFileDialog1.FileName, InStrRev(openFileDialog1.FileName, "."))
-                ' Small images are resized to 32 by 32.
-                ImageResizeAndSave(openFileDialog1.FileName, MyDocuments & "\Norvovia\imgs\" & HoraActual, 32, 32)
+                ' Small images are resized to 32 by 32; a picture that can't be read or saved
+                ' leaves the tile as it was.
+                If Not ImageResizeAndSave(openFileDialog1.FileName, MyDocuments & "\Norvovia\imgs\" & HoraActual, 32, 32) Then Exit Sub
                 _ButtonToHandleTag.ImgSmall = HoraActual
                 ' A large image takes precedence on the tile, so the preview shows the small one
                 ' only when there is no large image.
@@ -555,7 +556,7 @@ Public Class FormModify
     End Sub
 
     Private Sub TextBoxName_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxName.TextChanged
-        _ButtonToHandleToShow.Text = TextBoxName.Text
+        If CheckBoxShowText.Checked Then _ButtonToHandleToShow.Text = TextBoxName.Text Else _ButtonToHandleToShow.Text = ""
     End Sub
 
     Private Sub CheckBoxTextBold_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBoxTextBold.CheckedChanged

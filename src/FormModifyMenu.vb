@@ -228,8 +228,9 @@ Public Class FormModifyMenu
                 ' reports.
                 ImgLargeNewName &= Mid(ofd.FileName, InStrRev(ofd.FileName, "."))
 
-                ' The large image is resized to the nav button size; the small one to 32 x 32.
-                ImageResizeAndSave(ofd.FileName, MyDocuments & "\Norvovia\imgs\" & ImgLargeNewName, ButtonNavWidth, ButtonNavHeight)
+                ' The large image is resized to the nav button size; the small one to 32 x 32. A
+                ' picture that can't be read or saved leaves the menu as it was.
+                If Not ImageResizeAndSave(ofd.FileName, MyDocuments & "\Norvovia\imgs\" & ImgLargeNewName, ButtonNavWidth, ButtonNavHeight) Then Exit Sub
 
                 ' A large image always takes precedence on the preview and is centred.
                 _ButtonToHandleToShow.Image = GetImageFromFile(MyDocuments & "\Norvovia\imgs\" & ImgLargeNewName, True)
@@ -265,7 +266,7 @@ Public Class FormModifyMenu
                 DefaultGetImageDir = Mid(ofd.FileName, 1, InStrRev(ofd.FileName, IO.Path.DirectorySeparatorChar) - 1)
                 ImgSmallNewName &= Mid(ofd.FileName, InStrRev(ofd.FileName, "."))
 
-                ImageResizeAndSave(ofd.FileName, MyDocuments & "\Norvovia\imgs\" & ImgSmallNewName, 32, 32)
+                If Not ImageResizeAndSave(ofd.FileName, MyDocuments & "\Norvovia\imgs\" & ImgSmallNewName, 32, 32) Then Exit Sub
                 _ButtonToHandleTag.ImgSmall = ImgSmallNewName
                 ' A new small image shows on the preview, bottom right, only when no large image
                 ' is set.
@@ -434,7 +435,7 @@ Public Class FormModifyMenu
 
     'cambio de texto
     Private Sub TextBoxName_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxName.TextChanged
-        _ButtonToHandleToShow.Text = TextBoxName.Text
+        If CheckBoxShowText.Checked Then _ButtonToHandleToShow.Text = TextBoxName.Text Else _ButtonToHandleToShow.Text = ""
     End Sub
 
     'Negrita

@@ -213,7 +213,7 @@ Partial Public Class FormThemeEditor
                     ' name without a dot makes InStrRev return 0, and Mid then throws.
                     PathVal = ModuleComun.GetTimeStamp()
                     PathVal += Mid(.FileName, InStrRev(.FileName, "."))
-                    ImageResizeAndSave(OpenFD.FileName, MyDocuments & "\Norvovia\themes\" & PathVal, 48, 48)
+                    If Not ImageResizeAndSave(OpenFD.FileName, MyDocuments & "\Norvovia\themes\" & PathVal, 48, 48) Then Exit Sub
                     ButtonThemeImg.Image = GetImageFromFile(MyDocuments & "\Norvovia\themes\" & PathVal, False)
 
                     ' Only ThemeWorkingOn changes here; the XML gets the new icon when
@@ -221,6 +221,7 @@ Partial Public Class FormThemeEditor
                     ThemeWorkingOn.Icon = PathVal
                 End If
             End With
+            OpenFD.Dispose()
         Catch ex As Exception
             ShowError(10, "FormThemeEditor/ButtonThemeImg_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
@@ -292,6 +293,7 @@ Partial Public Class FormThemeEditor
 
             IgnoreEventsDueToSoftwareActions = False
         Catch ex As Exception
+            IgnoreEventsDueToSoftwareActions = False
             ShowError(10, "FormThemeEditor/ButtonAddTheme_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
@@ -368,20 +370,23 @@ Partial Public Class FormThemeEditor
 
                 If .ShowDialog() = Windows.Forms.DialogResult.OK Then
                     PathVal += Mid(.FileName, InStrRev(.FileName, "."))
-                    ' The background is scaled to FormMain's current size.
-                    ImageResizeAndSave(OpenFD.FileName, MyDocuments & "\Norvovia\themes\" & PathVal, FormMain.Width, FormMain.Height)
-                    PanelContent.BackgroundImage = GetImageFromFile(MyDocuments & "\Norvovia\themes\" & PathVal, True)
+                    ' The background is scaled to FormMain's current size; a picture that can't be
+                    ' read or saved changes nothing.
+                    If ImageResizeAndSave(OpenFD.FileName, MyDocuments & "\Norvovia\themes\" & PathVal, FormMain.Width, FormMain.Height) Then
+                        PanelContent.BackgroundImage = GetImageFromFile(MyDocuments & "\Norvovia\themes\" & PathVal, True)
 
-                    ThemeWorkingOn.BackgroundImg = PathVal
-                    ' Image and colour backgrounds are kept exclusive: choosing an image turns the
-                    ' colour off.
-                    ThemeWorkingOn.UseBackgroundImg = True
-                    ThemeWorkingOn.UseBackgroundColor = False
+                        ThemeWorkingOn.BackgroundImg = PathVal
+                        ' Image and colour backgrounds are kept exclusive: choosing an image turns the
+                        ' colour off.
+                        ThemeWorkingOn.UseBackgroundImg = True
+                        ThemeWorkingOn.UseBackgroundColor = False
 
-                    CheckBoxFondoImg.Checked = True
-                    CheckBoxFondoRGB.Checked = False
+                        CheckBoxFondoImg.Checked = True
+                        CheckBoxFondoRGB.Checked = False
+                    End If
                 End If
             End With
+            OpenFD.Dispose()
             IgnoreEventsDueToSoftwareActions = False
         Catch ex As Exception
             IgnoreEventsDueToSoftwareActions = False

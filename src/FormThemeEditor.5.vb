@@ -73,8 +73,8 @@ Partial Public Class FormThemeEditor
 
     Private Sub ButtonClose_Click(sender As Object, e As EventArgs) Handles ButtonClose.Click
         Try
-            ' The flag is never cleared here because the form closes. It stops check box handlers
-            ' from reacting while the theme is saved and reapplied.
+            ' The flag stops check box handlers from reacting while the theme is saved and
+            ' reapplied. It is cleared only when that fails, as the form then stays open.
             IgnoreEventsDueToSoftwareActions = True
             UpdateXMLThemes(False)
 
@@ -85,6 +85,7 @@ Partial Public Class FormThemeEditor
             FormMain.InitThemesApplyDefaults(False)
             Close()
         Catch ex As Exception
+            IgnoreEventsDueToSoftwareActions = False
             ShowError(10, "FormThemeEditor/ButtonClose_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub

@@ -421,7 +421,8 @@ Module ModuleComun
         End With
         Try
             Dim SmtpMail As New SmtpClient(If(Environment.GetEnvironmentVariable("NORVOVIA_SMTP_HOST"), "mail.vendor.example"), CInt(If(Environment.GetEnvironmentVariable("NORVOVIA_SMTP_PORT"), "25")))
-            SmtpMail.Credentials = New System.Net.NetworkCredential("info@vendor.example", "<SMTP_PASSWORD>")
+            ' The mailbox account comes from the settings NORVOVIA_SMTP_USER and NORVOVIA_SMTP_PASSWORD.
+            SmtpMail.Credentials = New System.Net.NetworkCredential(Environment.GetEnvironmentVariable("NORVOVIA_SMTP_USER"), Environment.GetEnvironmentVariable("NORVOVIA_SMTP_PASSWORD"))
             ' Send failures are swallowed. No retry is made and nothing is shown to the user.
             SmtpMail.Send(email)
         Catch ex As Exception
@@ -521,14 +522,17 @@ Module ModuleComun
             Dim themes = From theme In xmlThemes.Elements("Themes").ElementAtOrDefault(0).Elements("Theme") _
                               Where Not CStr(theme.Element("Id")) = "" _
                               Select theme
+            ' A theme without an Icon or BackgroundImg element adds an empty name.
             For Each Childnode As XElement In themes
-                rtn = rtn & "#" & Childnode.Element("Icon").Value
-                rtn = rtn & "#" & Childnode.Element("BackgroundImg").Value
+                rtn = rtn & "#" & CStr(Childnode.Element("Icon"))
+                rtn = rtn & "#" & CStr(Childnode.Element("BackgroundImg"))
             Next Childnode
 
             Return rtn
         Catch ex As Exception
-            Return ""
+            ' Nothing, not "": the caller's search then throws and the cleanup of the themes
+            ' folder ends before any file is deleted.
+            Return Nothing
         End Try
     End Function
 

@@ -802,15 +802,18 @@ Public Module ModuleGeneral
         Try
             If System.IO.File.Exists(strImageSrcPath) Then
                 ImageSource = Image.FromFile(strImageSrcPath)
-                If (ImageSource.Width / ImageSource.Height) > 1.3 Then
-                    If ImageSource.Width > ButtonNavWidth Then
-                        Return True
+                ' Disposed on return, so the file is not kept locked.
+                Using ImageSource
+                    If (ImageSource.Width / ImageSource.Height) > 1.3 Then
+                        If ImageSource.Width > ButtonNavWidth Then
+                            Return True
+                        Else
+                            Return False
+                        End If
                     Else
                         Return False
                     End If
-                Else
-                    Return False
-                End If
+                End Using
             Else
                 Return False
             End If
@@ -1157,14 +1160,15 @@ Public Module ModuleGeneral
 #Region "Functions: Scrolls"
 
     ''' <summary>
-    ''' Starts scrolling a container that has more than one area when the cursor nears an edge of
-    ''' its split panel. Within 5 pixels of the right edge it sets PanelScrollLeft; within 10 pixels
-    ''' of the left edge, PanelScrollRight. The flags keep a running scroll from being restarted. A
+    ''' Starts scrolling a container that has more than one area when the cursor, taken into the
+    ''' main form's client coordinates, nears an edge of its split panel. Within 5 pixels of the
+    ''' right edge it sets PanelScrollLeft; within 10 pixels of the left edge, PanelScrollRight.
+    ''' The flags keep a running scroll from being restarted. A
     ''' cursor more than 50 pixels from that edge, still within its half, sets the step to -5.
     ''' </summary>
     Public Sub ScrollUpdate(ByVal ScrollPanelContainer As _PanelContainer)
         Dim IsMoving As Boolean = False
-        Dim MouseLocation As Point = Cursor.Position
+        Dim MouseLocation As Point = FormMain.PointToClient(Cursor.Position)
         Dim SplitContainerPanel As SplitterPanel = CType(ScrollPanelContainer.Parent, SplitterPanel)
         Dim DistanceToParentRight As Integer = (SplitContainerPanel.Parent.Left + _
                                                 SplitContainerPanel.Width) - MouseLocation.X
@@ -1997,7 +2001,7 @@ Public Module ModuleGeneral
         Dim FoundControl As Control = topControl.GetChildAtPoint(topControl.PointToClient(desktopPoint))
         If Not IsNothing(FoundControl) Then
             If FoundControl.HasChildren Then
-                Return GetChildAtDesktopPoint(FoundControl, New Point(desktopPoint.X - FoundControl.Left, desktopPoint.Y - FoundControl.Top))
+                Return GetChildAtDesktopPoint(FoundControl, desktopPoint)
             Else
                 Return FoundControl
             End If

@@ -555,9 +555,11 @@ Public Class _Button
                     ' holds the fillers after this assignment.
                     ButtonDragging.Parent = ButtonDragFiller.Parent
                     Parent.Controls.Remove(ButtonDragFiller)
+                    ButtonDragFiller.Dispose()
                     ' ButtonDragFiller2 is Nothing unless a double-size button was dragged.
                     If Not IsNothing(ButtonDragFiller2) Then
                         Parent.Controls.Remove(ButtonDragFiller2)
+                        ButtonDragFiller2.Dispose()
                     End If
                 End If
                 ' Called directly so the scroll and drag flags end the same way as after an

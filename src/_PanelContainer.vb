@@ -81,7 +81,8 @@ Public Class _PanelContainer
     End Sub
 
     ''' <summary>
-    ''' Descends through form, SplitContainer, SplitterPanel, container, page and button. At each
+    ''' MousePoint is a screen point; it is first taken into the form's client coordinates. Then
+    ''' this descends through form, SplitContainer, SplitterPanel, container, page and button. At each
     ''' level the child's Left and Top are subtracted to give the point in that child's coordinates.
     ''' Any other layout, or any exception, does nothing.
     ''' </summary>
@@ -90,6 +91,7 @@ Public Class _PanelContainer
         Try
 
             Dim ElObject As Object
+            MousePoint = FormMain.PointToClient(MousePoint)
             ElObject = FormMain.GetChildAtPoint(MousePoint)
 
             If TypeOf ElObject Is SplitContainer Then 'Test if SplitContainer

@@ -18,7 +18,14 @@ Public Class BrowseTests
                          Assert.Contains(Shown(Launcher.Main.SplitContainerCenter.Panel2), Function(t) TagOf(t).BtnType = ModuleGeneral.BtnType.BtnUp OrElse TagOf(t).BtnType = ModuleGeneral.BtnType.BtnDown)
                          Raise(Launcher.Main.ButtonHome, "OnMouseEnter", EventArgs.Empty)
                          Assert.True(Launcher.Pump(Function() Not ShownNav().Any(Function(t) TagOf(t).name = "Deep") AndAlso MenuTile("Web") IsNot Nothing))
-                     End Sub, Sub() Prepare(Tree()))
+                     End Sub, Sub()
+                                  ' A note written into the file by hand, and a menu with no path attribute.
+                                  Prepare(Tree())
+                                  Dim Data = XDocument.Load(Path.Combine(Launcher.DataFolder, "datos.xml"))
+                                  Data.Root.AddFirst(New XComment("menus"))
+                                  Data.Root.Elements("ITEM").Last().Attribute("path").Remove()
+                                  Data.Save(Path.Combine(Launcher.DataFolder, "datos.xml"))
+                              End Sub)
     End Sub
 
     <Fact> Public Sub ClickingATileStartsItInItsFolderAndHidesTheWindow()

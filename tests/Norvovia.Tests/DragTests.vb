@@ -35,6 +35,10 @@ Public Class DragTests
                          StartDrag(NavTile("C"))
                          Dim LeftOfB = Over(NavTile("B"), 10, 60)
                          Assert.True(Launcher.Main.PictureBoxDragInsertLeft.Visible)
+                         ' The pointer leaves B onto the marker, which lies over it: the marker stays.
+                         Cursor.Position = Launcher.Main.PictureBoxDragInsertLeft.PointToScreen(New Point(2, 2))
+                         Raise(NavTile("B"), "OnDragLeave", EventArgs.Empty)
+                         Assert.True(Launcher.Main.PictureBoxDragInsertLeft.Visible)
                          Raise(NavTile("B"), "OnDragDrop", LeftOfB)
                          Assert.Equal({"2", "3"}, {Index("C"), Index("B")})
 

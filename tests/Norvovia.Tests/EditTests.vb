@@ -146,6 +146,9 @@ Public Class EditTests
                                                       Editor.ButtonGetPath.PerformClick()
                                                       PickFiles(Folder, "pic.png")
                                                       Editor.ButtonGetImgLarge.PerformClick()
+                                                      ' No picture: the small image stays unset.
+                                                      PickFiles(Folder, "tool.sh")
+                                                      Editor.ButtonGetImgSmall.PerformClick()
                                                       Editor.ButtonClose.PerformClick()
                                                   End Sub)
                          Press(Launcher.Main.ButtonMod)
@@ -154,6 +157,7 @@ Public Class EditTests
                          Assert.Equal(Folder, Saved.Attribute("runin").Value)
                          Assert.True(File.Exists(Path.Combine(Launcher.DataFolder, "imgs", Saved.Attribute("imglarge").Value)))
                          Assert.Equal(ModuleGeneral.ButtonNavWidth, Image.FromFile(Path.Combine(Launcher.DataFolder, "imgs", Saved.Attribute("imglarge").Value)).Width)
+                         Assert.Null(CStr(Saved.Attribute("imgsmall")).NullIfEmpty())
                      End Sub, Sub() Prepare(Tree()))
     End Sub
 
@@ -187,6 +191,8 @@ Public Class EditTests
     <Fact> Public Sub DeleteMenuRemovesTheMenuAndItsContent()
         Launcher.Run(Sub()
                          HoverForControls(MenuTile("Tools"))
+                         HoverForControls(NavTile("Editor"))
+                         HoverForControls(MenuTile("Tools"))
                          Dim Navs = Launcher.Main.SplitContainerCenter.Panel1.Controls.Count
                          Launcher.Reply(True)
                          ClickOn(Launcher.Main.ButtonDelMenu)
@@ -194,6 +200,9 @@ Public Class EditTests
                          Assert.Null(SavedItem("Editor"))
                          Assert.DoesNotContain(Shown(Launcher.Main.SplitContainerCenter.Panel2), Function(t) TagOf(t).name = "Tools")
                          Assert.True(Launcher.Main.SplitContainerCenter.Panel1.Controls.Count < Navs)
+                         ' The tile controls that the hover left on Editor stay with the window.
+                         Assert.False(Launcher.Main.PanelControl.IsDisposed)
+                         Assert.Same(Launcher.Main, Launcher.Main.PanelControl.Parent)
                      End Sub, Sub() Prepare(Tree()))
     End Sub
 

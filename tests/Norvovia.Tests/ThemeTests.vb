@@ -75,6 +75,16 @@ Public Class ThemeTests
                          Press(Launcher.Main.ButtonThemes)
                          Assert.Null(SavedTheme("Mine"))
                          Assert.NotNull(SavedTheme("Forrest"))
+                         ' Without the template's icon file the add fails, and the editor still follows the theme chosen.
+                         File.Delete(Path.Combine(Launcher.DataFolder, "themes", "7.jpg"))
+                         Launcher.Answer(Of FormThemeEditor)(Sub(Editor)
+                                                      Launcher.Reply(True)
+                                                      Editor.ButtonAddTheme.PerformClick()
+                                                      Editor.ComboBoxThemes.SelectedValue = SavedTheme("Night").Element("Id").Value
+                                                      Assert.Equal("Night", Editor.TextBoxThemeName.Text)
+                                                      Editor.ButtonAnular.PerformClick()
+                                                  End Sub)
+                         Press(Launcher.Main.ButtonThemes)
                      End Sub)
     End Sub
 

@@ -78,10 +78,11 @@ Public Module Tiles
         Launcher.Answer(Function(f) f.Text = "Open" AndAlso Not TypeOf f Is FormMsgBox, Sub(Picker)
                                      Dim FileName = Picker.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown)
                                      Dim Open = Picker.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open")
+                                     ' As a user looks at each folder the dialog shows: it makes the pictures' thumbnails
+                                     ' on a thread of its own, which fails or hangs when the dialog moves on before it ends.
+                                     Launcher.Pump(Function() False, 1)
                                      FileName.Text = Folder
                                      Open.PerformClick()
-                                     ' As a user looks at the folder: the dialog makes the pictures' thumbnails on a
-                                     ' thread of its own, which fails when the dialog closes before it ends.
                                      Launcher.Pump(Function() False, 1)
                                      FileName.Text = String.Join(" ", Names.Select(Function(n) ChrW(34) & n & ChrW(34)))
                                      Open.PerformClick()

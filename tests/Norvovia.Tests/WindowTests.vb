@@ -62,6 +62,10 @@ Public Class WindowTests
                          Press(Launcher.Main.ButtonCerrar)
                      End Sub, Sub()
                                   Prepare(Item("Photo", "/etc/hosts").WithImage("used.png"))
+                                  ' A theme without an icon.
+                                  Dim Themes = XDocument.Load(Path.Combine(Launcher.ProgramFolder, "Data", "InitThemes.xml"))
+                                  Themes.Root.Elements("Theme").First(Function(t) t.Element("Id").Value = "0").Element("Icon").Remove()
+                                  Themes.Save(Path.Combine(Launcher.DataFolder, "themes", "themes.xml"))
                                   For Each Name In {"imgs/used.png", "imgs/stray.png", "themes/stray.jpg"}
                                       File.WriteAllText(Path.Combine(Launcher.DataFolder, Name), "image")
                                   Next
