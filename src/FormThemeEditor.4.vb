@@ -213,12 +213,14 @@ Partial Public Class FormThemeEditor
                     ' name without a dot makes InStrRev return 0, and Mid then throws.
                     PathVal = ModuleComun.GetTimeStamp()
                     PathVal += Mid(.FileName, InStrRev(.FileName, "."))
-                    If Not ImageResizeAndSave(OpenFD.FileName, MyDocuments & "\Norvovia\themes\" & PathVal, 48, 48) Then Exit Sub
-                    ButtonThemeImg.Image = GetImageFromFile(MyDocuments & "\Norvovia\themes\" & PathVal, False)
+                    ' A picture that can't be read or saved changes nothing.
+                    If ImageResizeAndSave(OpenFD.FileName, MyDocuments & "\Norvovia\themes\" & PathVal, 48, 48) Then
+                        ButtonThemeImg.Image = GetImageFromFile(MyDocuments & "\Norvovia\themes\" & PathVal, False)
 
-                    ' Only ThemeWorkingOn changes here; the XML gets the new icon when
-                    ' UpdateXMLThemes next runs.
-                    ThemeWorkingOn.Icon = PathVal
+                        ' Only ThemeWorkingOn changes here; the XML gets the new icon when
+                        ' UpdateXMLThemes next runs.
+                        ThemeWorkingOn.Icon = PathVal
+                    End If
                 End If
             End With
             OpenFD.Dispose()
