@@ -376,7 +376,7 @@ Partial Public Class FormMain
                 ' buttonsmax) and the panel has nothing to its right (index_right is 0).
                 If TagButtonToHandle.index = ParentPanel.buttonsmax And ParentPanel.index_right = 0 Then
 
-                    Dim ReturnPanel = GetNewArea(UseCurrentContainer, 10, True, ParentPanel.Parent, Nothing, False)
+                    GetNewArea(UseCurrentContainer, 10, True, ParentPanel.Parent, Nothing, False)
 
                 End If
 
@@ -413,7 +413,6 @@ Partial Public Class FormMain
             Dim TagButtonToModify As ButtonTagStructure = _ButtonToHandle.Tag
             Dim PathButtonIndexToDel As Integer = 0
             Dim ParentPanel As _Panel = _ButtonToHandle.Parent
-            Dim ParentPanelContainer As _PanelContainer = ParentPanel.Parent 'PanelContainer in Container_Menus
 
 
             'CHECK IF THERE IS NOT ALREADY ANOTHER INSTANCES OF FormAddMenu OPEN (CAUSE OF GARBAGE OVERLAP), IF NOT OPEN FORMS

@@ -142,7 +142,6 @@ Partial Public Class FormMain
         Try
             If BusyImportingDueToAdd Then Exit Sub
 
-            Dim Obj As _Button = HomeButtonInMenu
             Me.Cursor = Cursors.Hand
             DropAndMoveRestRight = False
             DropAndMoveRestDown = False
@@ -366,7 +365,6 @@ Partial Public Class FormMain
     Public Sub BtnTheme_Click(sender As Object, e As EventArgs)
         Try
             If BusyImportingDueToAdd Then Exit Sub
-            Dim btnTag As BtnTagThemeStructure = sender.tag
             ShowThemeTimer.Stop()
             HideThemesTimer.Stop()
             ThemeTemporaryShown = sender.tag
@@ -382,7 +380,6 @@ Partial Public Class FormMain
         Try
             If BusyImportingDueToAdd Then Exit Sub
             Me.Cursor = Cursors.Hand
-            Dim btnTag As BtnTagThemeStructure = sender.tag
             ScrollsStop(False)
             ' Stops the panel from hiding while the pointer is on a theme button.
             HideThemesTimer.Stop()

@@ -8,7 +8,6 @@ Imports System.Security.Cryptography
 Imports System.Globalization.CultureInfo
 Imports System.Drawing.Imaging
 Imports System.Security.Permissions
-Imports Norvovia.ModuleGeneral.Compare
 
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form

@@ -536,8 +536,6 @@ Partial Public Class FormMain
 
             Dim MyPnlCtnr As _PanelContainer = rightPanelArea.Parent
 
-            Dim Found As Boolean = False
-
             ' -- name & path
             Dim FName As String = "" ' file name (no path or extension) uppercase
             Dim FPath As String = "" ' file path (no file name)

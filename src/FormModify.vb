@@ -193,7 +193,6 @@ Public Class FormModify
     Private Sub ButtonGetImgLarge_Click(sender As System.Object, e As System.EventArgs) Handles ButtonGetImgLarge.Click
         Try
             Dim HoraActual As String = GetTimeStamp()
-            Dim FileOld As String = _ButtonToHandleTag.ImgLarge
             ' Create an instance of the open file dialog box.
             Dim openFileDialog1 As OpenFileDialog = New OpenFileDialog()
             Dim resized As Boolean = False
@@ -283,7 +282,6 @@ Public Class FormModify
     Private Sub ButtonGetImgSmall_Click(sender As System.Object, e As System.EventArgs) Handles ButtonGetImgSmall.Click
         Try
             Dim HoraActual As String = GetTimeStamp()
-            Dim FileOld As String = _ButtonToHandleTag.ImgSmall
 
             ' Create an instance of the open file dialog box.
             Dim openFileDialog1 As OpenFileDialog = New OpenFileDialog()
@@ -324,7 +322,6 @@ Public Class FormModify
     Private Sub ButtonDelLarge_Click(sender As System.Object, e As System.EventArgs) Handles ButtonDelLarge.Click
         Try
             If _ButtonToHandleTag.ImgLarge <> "" Then
-                Dim DeleteOldFile As String = _ButtonToHandleTag.ImgLarge
                 _ButtonToHandleTag.ImgLarge = ""
                 If _ButtonToHandleTag.ImgSmall = "" Then
                     ' With the large image gone, the small image or else the path icon takes its
@@ -346,7 +343,6 @@ Public Class FormModify
     Private Sub ButtonDelSmall_Click(sender As System.Object, e As System.EventArgs) Handles ButtonDelSmall.Click
         Try
             If _ButtonToHandleTag.ImgSmall <> "" Then
-                Dim DeleteOldFile As String = _ButtonToHandleTag.ImgSmall
                 _ButtonToHandleTag.ImgSmall = ""
                 If _ButtonToHandleTag.ImgLarge = "" Then
                     _ButtonToHandleToShow.Image = ExtractIconMS.GetIcon(TextBoxEnlace.Text).ToBitmap
@@ -736,7 +732,6 @@ Public Class FormModify
 #Region "Return to default"
 
     Private Sub ButtonToDefault_Click(sender As System.Object, e As System.EventArgs) Handles ButtonToDefault.Click
-        Dim ButtonToHandleXElement As Xml.Linq.XElement = _ButtonToHandleTag.Xelement
         Try
             ' SetDefault is never set back to False, so any later OK in this form would also apply
             ' the defaults.

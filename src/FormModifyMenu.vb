@@ -120,8 +120,6 @@ Public Class FormModifyMenu
             TextBoxName.Top = BtnBackColor.Top + BtnBackColor.Height + 25
             LabelName.Top = TextBoxName.Top - LabelName.Height - 2
 
-            Dim ColorTitleColor As System.Drawing.Color
-
             '*****************
             CheckBoxTextBold.Checked = False
             ' A missing or empty attribute leaves the box unchecked. A value that doesn't convert
@@ -205,11 +203,9 @@ Public Class FormModifyMenu
     Private Sub ButtonGetImgLarge_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonGetImgLarge.Click
         Try
             Dim ImgLargeNewName As String
-            Dim ImgLargeOldName As String
             ' The stored copy is named by a timestamp, so each pick writes a new file and the
             ' earlier one is left in place.
             ImgLargeNewName = GetTimeStamp()
-            ImgLargeOldName = _ButtonToHandleTag.ImgLarge
 
             Dim ofd As New OpenFileDialog()
 
@@ -249,9 +245,7 @@ Public Class FormModifyMenu
     Private Sub ButtonGetImgSmall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonGetImgSmall.Click
         Try
             Dim ImgSmallNewName As String
-            Dim ImgSmallOldName As String
             ImgSmallNewName = GetTimeStamp()
-            ImgSmallOldName = _ButtonToHandleTag.ImgSmall
 
             Dim ofd As New OpenFileDialog()
 
@@ -290,7 +284,6 @@ Public Class FormModifyMenu
             ' Does nothing when there is no image. Otherwise the preview falls back to the small
             ' image, or the folder icon when there is neither.
             If _ButtonToHandleTag.ImgLarge <> "" Then
-                Dim ImgLargeOldName As String = _ButtonToHandleTag.ImgLarge
                 _ButtonToHandleTag.ImgLarge = ""
                 If _ButtonToHandleTag.ImgSmall = "" Then
                     _ButtonToHandleToShow.Image = My.Resources.folder_26x26
@@ -310,7 +303,6 @@ Public Class FormModifyMenu
     Private Sub ButtonDelSmall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonDelSmall.Click
         Try
             If _ButtonToHandleTag.ImgSmall <> "" Then
-                Dim ImgSmallOldName As String = _ButtonToHandleTag.ImgSmall
                 _ButtonToHandleTag.ImgSmall = ""
                 ' With a large image present the preview already shows it, so only the tag and the
                 ' picker change.
@@ -536,7 +528,6 @@ Public Class FormModifyMenu
 
     'ButtonToDefault_Click Seteamos default color y pos
     Private Sub ButtonToDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonToDefault.Click
-        Dim _XML As XElement = _ButtonToHandleTag.Xelement
         Try
             ' Reset saves and closes at once through the OK handler, with SetDefault forcing the
             ' default branch.

@@ -7,8 +7,6 @@ Partial Public Class FormThemeEditor
         Try
             InitControls()
 
-            Dim themeId As String = FormMain.CurrentTheme.Id
-
             ' SetFormDesign below reads ThemeWorkingOn, so the selection and its handler must run
             ' before it. The handler is called directly rather than left to the
             ' SelectedIndexChanged event.
@@ -44,8 +42,6 @@ Partial Public Class FormThemeEditor
     End Sub
 
     Private Sub SetFormDesign()
-
-        Dim BckColor As Color
 
         Try
             ' Background Image
@@ -94,8 +90,6 @@ Partial Public Class FormThemeEditor
 
         Dim filename As String
         Dim filename_name As String
-
-        Dim NewButtonChangeRGBTitel As Button
 
         Try
             ' Init ComboBoxThemes

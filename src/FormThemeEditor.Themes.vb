@@ -1,6 +1,5 @@
 Imports System.Xml
 Imports System.Xml.Serialization
-Imports MBProgressBar.MBProgressBar
 Imports System.Runtime.InteropServices
 
 Partial Public Class FormThemeEditor

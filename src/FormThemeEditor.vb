@@ -1,7 +1,5 @@
 Imports Norvovia.ModuleGeneral
-Imports Norvovia.ModuleDB
 Imports Norvovia.ModuleComun
-Imports Norvovia.ModuleThemeAttributes
 Imports System.Data.OleDb
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class FormThemeEditor

@@ -498,7 +498,6 @@ Public Module ModuleGeneral
             'Create a Container
             If CreateContainer Then
                 Dim NewContainer As _PanelContainer
-                Dim ContainerSize As System.Drawing.Size
                 If Area = AreaEnum.AreaNav Then
                     NewContainer = New _PanelContainer(AreaNavContainer_Index, Area)
                     With NewContainer
@@ -904,7 +903,6 @@ Public Module ModuleGeneral
 
 
             If LocationOnDraggedButton.X > 0 And LocationOnDraggedButton.X < 25 Then
-                Dim Testcontainer2 As Control = FormMain.PictureBoxDragInsertLeft.Parent
                 If Not FormMain.PictureBoxDragInsertLeft.Parent Is InButton.Parent Then
                     With FormMain.PictureBoxDragInsertTop
                         .Parent = FormMain
@@ -1640,7 +1638,6 @@ Public Module ModuleGeneral
     ''' </summary>
     Public Sub DropButtonHereAndMoveDown(ByVal ButtonToDrop As _Button, ByVal Location As Integer, ByRef AreaToUpdate As _Panel)
         Try
-            Dim ButtonTagLocal As ButtonTagStructure = CType(ButtonToDrop.Tag, ButtonTagStructure)
             Dim ButtonTagNew As ButtonTagStructure
             Dim ButtonAtRight As _Button
             Dim ButtonAtBelow As _Button
@@ -1882,7 +1879,6 @@ Public Module ModuleGeneral
         Dim AreaToHandle2 As _Panel = Area
         Dim Button1 As _Button = Nothing
         Dim Button2 As _Button = Nothing
-        Dim moved As Boolean = False
 
         Try
 
@@ -1989,8 +1985,7 @@ Public Module ModuleGeneral
     '=========================================================================================
     'Returns the deepest control under the mouse cursor
     Public Function GetControlUnderMouse(ByVal topControl As Control) As Control
-        Dim FoundControl As Control = GetChildAtDesktopPoint(topControl, Cursor.Position)
-        Return FoundControl
+        Return GetChildAtDesktopPoint(topControl, Cursor.Position)
     End Function
 
     ''' <summary>

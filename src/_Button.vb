@@ -319,8 +319,6 @@ Public Class _Button
             Dim new_btn_from_menuString As ButtonTagStructure = temp_btn.Tag
             Dim actualpanel_iN As _Panel = temp_btn.Parent
             Dim actualpanel_iN_parent As _PanelContainer = actualpanel_iN.Parent
-            Dim oldpanel_iN_parent As _PanelContainer = ButtonDraggingFromArea.Parent
-            Dim indexInPanel As Integer = ButtonDraggingTag.index
 
             SetBtnDesign(temp_btn, temp_btn.TheBtnType, BtnStyle.StyleDefault)
 
@@ -369,7 +367,6 @@ Public Class _Button
     End Sub
     Private Sub _Button_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
         Try
-            Dim MousePosic As Point = System.Windows.Forms.Cursor.Position
             Dim TempButton As _Button = DirectCast(sender, _Button)
             ' These flags are shared with DragOver, DragLeave and QueryContinueDrag. They are
             ' cleared on every enter so a decision made over the previous target cannot carry over
@@ -381,9 +378,7 @@ Public Class _Button
             If TempButton Is ButtonDragging Then
                 Exit Sub
             ElseIf (TempButton.Parent.Parent.Name = ButtonDraggingFromArea.Parent.Name) And (ButtonDragging.index = TempButton.index) Then
-                Dim TempButtonLocal As _Button = sender
-                SetBtnDesign(TempButtonLocal, TheBtnType, BtnStyle.StyleOnDragEnter)
-                sender = TempButtonLocal
+                SetBtnDesign(TempButton, TheBtnType, BtnStyle.StyleOnDragEnter)
                 e.Effect = DragDropEffects.None
                 DragEnterDecidedNoDrop = True
                 Exit Sub
@@ -455,9 +450,7 @@ Public Class _Button
 
                 ' Only targets that accept the drop are highlighted.
                 If Not e.Effect = DragDropEffects.None Then
-                    Dim TempButtonLocal As _Button = sender
-                    SetBtnDesign(TempButtonLocal, TheBtnType, BtnStyle.StyleOnDragEnter)
-                    sender = TempButtonLocal
+                    SetBtnDesign(TempButton, TheBtnType, BtnStyle.StyleOnDragEnter)
                 End If
             End If
         Catch ex As Exception
@@ -515,9 +508,7 @@ Public Class _Button
     ''' </summary>
     Private Sub _Button_DragLeave(sender As Object, e As System.EventArgs) Handles Me.DragLeave
         Try
-            Dim TempButtonLocal As _Button = sender
-            SetBtnDesign(TempButtonLocal, TheBtnType, BtnStyle.StyleDefault)
-            sender = TempButtonLocal
+            SetBtnDesign(sender, TheBtnType, BtnStyle.StyleDefault)
             StopDragInsertIndicators(sender, MousePosition)
             ButtonDraggingInArea = False
             FormMain._Button_MouseLeave(sender, New EventArgs)
