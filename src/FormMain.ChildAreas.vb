@@ -275,7 +275,7 @@ Partial Public Class FormMain
             ButtonStop.Visible = False
             ButtonHome.Visible = True
             LabelLocation.Visible = True
-            ShowError(DelayHideMenuTopAccelerate, "AddChildAreas: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, True)
+            ShowError(10, "AddChildAreas: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, True)
         End Try
     End Sub
     Public Function ShowMsgBox(ByVal PreviousMsg As String, ByVal Msg As String, ByVal MyMsgStyle As MsgBoxStyle, _
@@ -416,7 +416,7 @@ Partial Public Class FormMain
             NotifyIconGomi.BalloonTipTitle = "Zenvirio 8   " & ZenvirioVersion
             NotifyIconGomi.BalloonTipIcon = ToolTipIcon.Info
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "InitNotifyIcon: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(10, "InitNotifyIcon: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub NotifyIconCerrar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -434,7 +434,7 @@ Partial Public Class FormMain
                 Application.Exit()
             End If
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "NotifyIconCerrar_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(10, "NotifyIconCerrar_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
     Private Sub NotifyIconGomi_BalloonTipClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyIconGomi.BalloonTipClosed
@@ -453,7 +453,7 @@ Partial Public Class FormMain
             Me.TopMost = False
         Else
             ' Shown for 2000 ms, only when the form is hidden and no balloon has closed yet.
-            If Not BalloonTipClicked Then NotifyIconGomi.ShowBalloonTip(DelayDisplayControlOnButton)
+            If Not BalloonTipClicked Then NotifyIconGomi.ShowBalloonTip(2000)
         End If
     End Sub
 #End Region

@@ -249,9 +249,9 @@ Partial Class FormMain
         '
         'ToolTipMain
         '
-        Me.ToolTipMain.AutomaticDelay = DelayHideLanguages
+        Me.ToolTipMain.AutomaticDelay = 1000
         Me.ToolTipMain.AutoPopDelay = 10000
-        Me.ToolTipMain.BackColor = System.Drawing.Color.FromArgb(CType(CType(167, Byte), Integer), CType(CType(65, Byte), Integer), DelayHideMenuTopAccelerate)
+        Me.ToolTipMain.BackColor = System.Drawing.Color.FromArgb(CType(CType(167, Byte), Integer), CType(CType(65, Byte), Integer), CType(CType(10, Byte), Integer))
         Me.ToolTipMain.ForeColor = System.Drawing.Color.White
         Me.ToolTipMain.InitialDelay = 200
         Me.ToolTipMain.IsBalloon = True
@@ -265,7 +265,7 @@ Partial Class FormMain
         Me.LabelLocation.Font = New System.Drawing.Font("Arial", 15.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.LabelLocation.ForeColor = System.Drawing.Color.White
         Me.LabelLocation.Location = New System.Drawing.Point(0, 0)
-        Me.LabelLocation.Margin = New System.Windows.Forms.Padding(DelayHideMenuTopAccelerate, 0, 0, 0)
+        Me.LabelLocation.Margin = New System.Windows.Forms.Padding(10, 0, 0, 0)
         Me.LabelLocation.Name = "LabelLocation"
         Me.LabelLocation.Size = New System.Drawing.Size(0, 23)
         Me.LabelLocation.TabIndex = 0
@@ -424,7 +424,7 @@ Partial Class FormMain
         Me.ButtonAdd.Name = "ButtonAdd"
         Me.ButtonAdd.Padding = New System.Windows.Forms.Padding(0, 0, 1, 1)
         Me.ButtonAdd.Size = New System.Drawing.Size(30, 30)
-        Me.ButtonAdd.TabIndex = DelayHideMenuTopAccelerate
+        Me.ButtonAdd.TabIndex = 10
         Me.ButtonAdd.TabStop = False
         Me.ButtonAdd.UseVisualStyleBackColor = False
         '
@@ -651,7 +651,7 @@ Partial Class FormMain
         Me.LabelLogo.Margin = New System.Windows.Forms.Padding(0, 3, 3, 3)
         Me.LabelLogo.Name = "LabelLogo"
         Me.LabelLogo.Padding = New System.Windows.Forms.Padding(0, 0, 0, 6)
-        Me.LabelLogo.Size = New System.Drawing.Size(DelayHideMenuTop, PanelTopMenuHeight)
+        Me.LabelLogo.Size = New System.Drawing.Size(100, PanelTopMenuHeight)
         Me.LabelLogo.TabIndex = 0
         Me.LabelLogo.Text = "Zenvirio 8"
         Me.LabelLogo.TextAlign = System.Drawing.ContentAlignment.BottomLeft

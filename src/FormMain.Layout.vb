@@ -57,7 +57,7 @@ Partial Public Class FormMain
                 End If
             Next
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "InitThemesApplyDefaults: " & ex.Message & vbNewLine & vbNewLine &
+            ShowError(10, "InitThemesApplyDefaults: " & ex.Message & vbNewLine & vbNewLine &
                      ex.StackTrace, True, True, False)
         End Try
     End Sub
@@ -327,7 +327,7 @@ Partial Public Class FormMain
             With FlowLayoutPanelThemes
                 .VerticalScroll.Maximum = 0
                 .AutoScroll = True
-                .Width = DelayShowMenuRelatedContainers
+                .Width = 300
                 .Top = 3
                 .Height = 38
                 .FlowDirection = FlowDirection.LeftToRight
@@ -402,7 +402,7 @@ Partial Public Class FormMain
             ButtonDelMenuFiller.Left = ButtonAddMenu.Left + ButtonAddMenu.Width + y
 
             'remodification of mod delete button size if button area is small
-            If ButtonNavWidth < DelayHideMenuTop Then
+            If ButtonNavWidth < 100 Then
                 If ButtonNavWidth = 80 Then
                     ButtonMod.Left = x + 1
                 Else
@@ -450,7 +450,7 @@ Partial Public Class FormMain
             BackgroundWorkerHandShake.WorkerSupportsCancellation = False
 
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "InitControls: " & ex.Message & vbNewLine & vbNewLine &
+            ShowError(10, "InitControls: " & ex.Message & vbNewLine & vbNewLine &
                      ex.StackTrace, True, True, False)
         End Try
 
@@ -474,7 +474,7 @@ Partial Public Class FormMain
             System.Windows.Forms.Application.Exit()
         Catch ex As Exception
             SplitContainerCenter.ResumeLayout()
-            ShowError(DelayHideMenuTopAccelerate, "CreatePanelsAndButtons: " & ex.Message & vbNewLine & vbNewLine &
+            ShowError(10, "CreatePanelsAndButtons: " & ex.Message & vbNewLine & vbNewLine &
                      ex.StackTrace, True, True, False)
         End Try
 

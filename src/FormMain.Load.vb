@@ -18,7 +18,7 @@ Partial Public Class FormMain
         Dim CursorPoint As Point = System.Windows.Forms.Cursor.Position
         If Not IsNothing(ButtonDragging) Then
             ' The dragged button is kept 10 pixels right of and below the cursor position.
-            ButtonDragging.Location = New Point(CursorPoint.X + DelayHideMenuTopAccelerate, CursorPoint.Y + DelayHideMenuTopAccelerate)
+            ButtonDragging.Location = New Point(CursorPoint.X + 10, CursorPoint.Y + 10)
         End If
     End Sub
 
@@ -102,7 +102,7 @@ Partial Public Class FormMain
             xmlProgramas.Add(NewNode)
             Return NewNode
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "AddDefaultFolder: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(10, "AddDefaultFolder: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
             Return Nothing
         End Try
     End Function
@@ -143,7 +143,7 @@ Partial Public Class FormMain
                 End If
             End If
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "AddDefaultLink: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(10, "AddDefaultLink: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -250,7 +250,7 @@ Partial Public Class FormMain
             ButtonLang.Visible = True
             HandleVisibilityChanges = OldHandleVisibilityChanges
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "LoadXMLLanguages: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(10, "LoadXMLLanguages: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
 
@@ -264,7 +264,7 @@ Partial Public Class FormMain
             ProgDataSet.WriteXml(Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\Norvovia\prog.xml", XmlWriteMode.WriteSchema)
             LoadXMLLanguages()
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "SetLanguage: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(10, "SetLanguage: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
 
@@ -402,7 +402,7 @@ Partial Public Class FormMain
             ' Archivo de control de ejecucion simultanea de Zenvirio
             If Not IO.File.Exists(MyDocuments & "\Norvovia\doublerun.txt") Then IO.File.Copy(Environment.CurrentDirectory & "\Data\doublerun.txt", MyDocuments & "\Norvovia\doublerun.txt", True)
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "FindCreateXMLDatos: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(10, "FindCreateXMLDatos: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
 

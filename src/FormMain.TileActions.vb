@@ -33,7 +33,7 @@ Partial Public Class FormMain
             SetBtnDesign(sender, sender.TheBtnType, BtnStyle.StyleDefault)
 
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "FormMain/_Button_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "FormMain/_Button_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub OpenProgDoc()
@@ -65,13 +65,13 @@ Partial Public Class FormMain
                         DoHandShakeTimer.Start()
                     End If
                     Me.Visible = False
-                    ' The tray balloon stays DelayDisplayControlOnButton ms (2 s) and is no longer
+                    ' The tray balloon stays 2000 ms (2 s) and is no longer
                     ' shown once the user has clicked it.
-                    If BalloonTipClicked = False Then NotifyIconGomi.ShowBalloonTip(DelayDisplayControlOnButton)
+                    If BalloonTipClicked = False Then NotifyIconGomi.ShowBalloonTip(2000)
                 End If
             End If
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "OpenProgDoc: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "OpenProgDoc: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     ''' <summary>
@@ -99,7 +99,7 @@ Partial Public Class FormMain
         Me.Visible = False
         ' No balloon is shown when its text is empty.
         If NotifyIconGomi.BalloonTipText <> "" Then
-            If BalloonTipClicked = False Then NotifyIconGomi.ShowBalloonTip(DelayDisplayControlOnButton)
+            If BalloonTipClicked = False Then NotifyIconGomi.ShowBalloonTip(2000)
         End If
     End Sub
     Private Sub ButtonMod_Click(sender As System.Object, e As System.EventArgs) Handles ButtonMod.Click
@@ -125,7 +125,7 @@ Partial Public Class FormMain
             End If
             PanelControlKeepOpen = False
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "ButtonMod_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "ButtonMod_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Protected Overrides ReadOnly Property CreateParams() As System.Windows.Forms.CreateParams
@@ -151,7 +151,7 @@ Partial Public Class FormMain
             ' refused.
             e.Effect = DragDropEffects.None
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "_Button/_Button_DragEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "_Button/_Button_DragEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonHome_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonHome.MouseEnter
@@ -166,7 +166,7 @@ Partial Public Class FormMain
             TimerShowMenuRelatedContainers.Interval = DelayShowMenuRelatedContainers
             TimerShowMenuRelatedContainers.Start()
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "ButtonHome_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "ButtonHome_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonHome_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonHome.MouseLeave
@@ -205,7 +205,7 @@ Partial Public Class FormMain
                 PanelControl.Visible = False
             End If
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "ButtonDel_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "ButtonDel_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonAdd_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAdd.MouseEnter
@@ -299,7 +299,7 @@ Partial Public Class FormMain
                                 ' The new link filled the last slot (index equals buttonsmax) and
                                 ' index_right is 0, so a further area is requested in the same
                                 ' container.
-                                ParC = GetNewArea(UseCurrentContainer, DelayHideMenuTopAccelerate, True, ParC_Parent, Nothing, False)
+                                ParC = GetNewArea(UseCurrentContainer, AreaEnum.AreaNav, True, ParC_Parent, Nothing, False)
                             End If
                         End If
                     End If
@@ -307,7 +307,7 @@ Partial Public Class FormMain
             End If
             PanelControlKeepOpen = False
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "ButtonWWW_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "ButtonWWW_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonThemes_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonThemes.Click
@@ -338,7 +338,7 @@ Partial Public Class FormMain
                 Next
             End If
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "ButtonThemes_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "ButtonThemes_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonThemes_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonThemes.MouseEnter
@@ -356,7 +356,7 @@ Partial Public Class FormMain
             HideThemesTimer.Start()
             UpdateGlobalVariablesAndDesignWithThisTheme(CurrentTheme)
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "ButtonThemes_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "ButtonThemes_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonThemes_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonThemes.MouseLeave
@@ -373,7 +373,7 @@ Partial Public Class FormMain
             ' previews it.
             SetThisThemeAsDefault(ThemeTemporaryShown)
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "BtnTheme_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "BtnTheme_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub BtnTheme_MouseEnter(sender As Object, e As EventArgs)
@@ -389,7 +389,7 @@ Partial Public Class FormMain
             ShowThemeTimer.Interval = DelayShowTheme
             ShowThemeTimer.Start()
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "BtnTheme_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "BtnTheme_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub BtnTheme_MouseLeave(ByVal sender As Object, ByVal e As EventArgs)
@@ -407,7 +407,7 @@ Partial Public Class FormMain
             HideThemesTimer.Interval = DelayHideThemes
             HideThemesTimer.Start()
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "BtnTheme_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "BtnTheme_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
 End Class

@@ -434,7 +434,7 @@ Partial Public Class FormMain
                 BackgroundWorkerAddFiles.RunWorkerAsync(FileDialog.FileNames)
             End If
         Catch ex As Exception
-            ShowError(DelayHideMenuTopAccelerate, "ButtonAdd_MouseClick: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(10, "ButtonAdd_MouseClick: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -493,7 +493,7 @@ Partial Public Class FormMain
                 ' ------
 
 
-                Thread.Sleep(DelayShowMenuRelatedContainers)
+                Thread.Sleep(300)
 
                 ' --- repetir para el número de imágenes
 
