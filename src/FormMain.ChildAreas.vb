@@ -29,8 +29,8 @@ Partial Public Class FormMain
         If Not IsNothing(MenuButton) Then BackTrackMenuButtonStruc = CType(MenuButton.Tag, ButtonTagStructure)
         Try
             If FirstRun Then
-                CurrentMenus = GetNewArea(UseNewContainer, 20, False, Nothing, inXmlNode, ContainerShow)
-                CurrentNavs = GetNewArea(UseNewContainer, 10, False, Nothing, inXmlNode, ContainerShow)
+                CurrentMenus = GetNewArea(UseNewContainer, AreaEnum.AreaMenu, False, Nothing, inXmlNode, ContainerShow)
+                CurrentNavs = GetNewArea(UseNewContainer, AreaEnum.AreaNav, False, Nothing, inXmlNode, ContainerShow)
                 LabelLocation.Text = "START"
                 MyStruc = GetButtonTag(BtnType.BtnHome, AreaEnum.AreaMenu, CurrentNavs.Parent.Name, "1", 0)
                 '.................ADD HOME BUTTON AT FIRST POSITION.................
@@ -181,7 +181,7 @@ Partial Public Class FormMain
                                             ' MenuButton.Parent.Parent.Name for the down button,
                                             ' so MenuButton must not be Nothing here.
                                             If IsNothing(CurrentMenus) Then
-                                                CurrentMenus = GetNewArea(UseNewContainer, 20, False, Nothing, inXmlNode, False)
+                                                CurrentMenus = GetNewArea(UseNewContainer, AreaEnum.AreaMenu, False, Nothing, inXmlNode, False)
                                                 NewBtnMenuSet = GetButtonTag(BtnType.BtnDown, AreaEnum.AreaMenu, "", MenuButton.Parent.Parent.Name, 0)
                                                 '.................ADD MTAREADOWN AT LAST POSITION.................
                                                 CurrentMenus = CurrentMenus.InsertButton(NewBtnMenuSet, BackTrackMenuButton)
@@ -209,14 +209,14 @@ Partial Public Class FormMain
                                                 End If
                                             Else
                                                 '.................ADD NEW NAV BUTTON.................
-                                                CurrentNavs_ = GetNewArea(UseNewContainer, 10, True, Nothing, MyStruc.Xelement, False)
+                                                CurrentNavs_ = GetNewArea(UseNewContainer, AreaEnum.AreaNav, True, Nothing, MyStruc.Xelement, False)
                                                 MyStruc.Container_Navs_Name = CurrentNavs_.Parent.Name
                                                 CurrentMenus = CurrentMenus.InsertButton(MyStruc, BackTrackMenuButton)
                                             End If
                                         Case AreaEnum.AreaNav
                                             If IsNothing(CurrentNavs) Then
                                                 'Create the container
-                                                CurrentNavs = GetNewArea(UseNewContainer, 10, False, Nothing, inXmlNode, False)
+                                                CurrentNavs = GetNewArea(UseNewContainer, AreaEnum.AreaNav, False, Nothing, inXmlNode, False)
                                             End If
                                             CurrentNavs = CurrentNavs.InsertButton(MyStruc, BackTrackMenuButton)
                                             '''''Assign Container_Navs_Name to contained child nav in Menu button tag structure''''''
@@ -245,7 +245,7 @@ Partial Public Class FormMain
             ' names a nav container.
             If IsNothing(CurrentNavs) Then
                 If Not IsNothing(MenuButton) Then
-                    CurrentNavs = GetNewArea(UseNewContainer, 10, True, Nothing, inXmlNode, ContainerHide)
+                    CurrentNavs = GetNewArea(UseNewContainer, AreaEnum.AreaNav, True, Nothing, inXmlNode, ContainerHide)
                     BackTrackMenuButtonStruc.Container_Navs_Name = CurrentNavs.Parent.Name
                     MenuButton.Tag = BackTrackMenuButtonStruc
                 End If
@@ -256,7 +256,7 @@ Partial Public Class FormMain
             ' only the down button that leads back to the parent's area.
             If IsNothing(CurrentMenus) Then
                 If Not IsNothing(MenuButton) Then
-                    CurrentMenus = GetNewArea(UseNewContainer, 20, False, Nothing, inXmlNode, ContainerHide)
+                    CurrentMenus = GetNewArea(UseNewContainer, AreaEnum.AreaMenu, False, Nothing, inXmlNode, ContainerHide)
                     BackTrackMenuButtonStruc.Container_Menus_Name = CurrentMenus.Parent.Name
                     MenuButton.Tag = BackTrackMenuButtonStruc
                     NewBtnMenuSet = GetButtonTag(BtnType.BtnDown, AreaEnum.AreaMenu, "", MenuButton.Parent.Parent.Name, 0)
@@ -275,7 +275,7 @@ Partial Public Class FormMain
             ButtonStop.Visible = False
             ButtonHome.Visible = True
             LabelLocation.Visible = True
-            ShowError(10, "AddChildAreas: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, True)
+            ShowError(MsgErrorId.err_codigo, "AddChildAreas: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, True)
         End Try
     End Sub
     Public Function ShowMsgBox(ByVal PreviousMsg As String, ByVal Msg As String, ByVal MyMsgStyle As MsgBoxStyle, _
@@ -333,14 +333,14 @@ Partial Public Class FormMain
             frmMsg.TopMost = True
             ' And 112 (&H70) keeps only the icon bits: Critical 16, Question 32, Exclamation 48,
             ' Information 64. Information also shows the exclamation image.
-            Select Case MyMsgStyle And 112 '&H70 '112
-                Case 16 '&H10 '16
+            Select Case MyMsgStyle And 112
+                Case MsgBoxStyle.Critical
                     frmMsg.ButtonIcon.Image = My.Resources.critical
-                Case 48 '&H30 '48
+                Case MsgBoxStyle.Exclamation
                     frmMsg.ButtonIcon.Image = My.Resources.exclamation
-                Case 64 '&H40 '64
+                Case MsgBoxStyle.Information
                     frmMsg.ButtonIcon.Image = My.Resources.exclamation
-                Case 32 '&H20 '32
+                Case MsgBoxStyle.Question
                     frmMsg.ButtonIcon.Image = My.Resources.question
                 Case Else
                     frmMsg.ButtonIcon.Image = My.Resources.exclamation
@@ -350,22 +350,22 @@ Partial Public Class FormMain
             ' And 7 keeps the button-set bits. Only OK (0), OK/Cancel (1) and Yes/No (4) get
             ' labels.
             Select Case MyMsgStyle And 7
-                Case 0
+                Case MsgBoxStyle.OkOnly
                     frmMsg.ButtonDefault.Text = DataRowLanguageTexts("TxtOK").ToString
                     frmMsgBtnTypes = MsgBoxStyle.OkOnly
-                Case 1
+                Case MsgBoxStyle.OkCancel
                     frmMsg.ButtonDefault.Text = DataRowLanguageTexts("TxtOK").ToString
                     frmMsg.ButtonAlternative.Text = DataRowLanguageTexts("TxtCANCEL").ToString
                     frmMsgBtnTypes = MsgBoxStyle.OkCancel
-                Case 2
+                Case MsgBoxStyle.AbortRetryIgnore
                     'Abort, Retry, and Ignore. The message box contains three push buttons: Abort, Retry, and Ignore.
-                Case 3
+                Case MsgBoxStyle.YesNoCancel
                     'Yes, No, and Cancel. The message box contains three push buttons: Yes, No, and Cancel.
-                Case 4
+                Case MsgBoxStyle.YesNo
                     frmMsg.ButtonDefault.Text = DataRowLanguageTexts("TxtYES").ToString
                     frmMsg.ButtonAlternative.Text = DataRowLanguageTexts("TxtNO").ToString
                     frmMsgBtnTypes = MsgBoxStyle.YesNo
-                Case 5
+                Case MsgBoxStyle.RetryCancel
                     'Retry and Cancel. The message box contains two push buttons: Retry and Cancel.
                 Case Else
                     frmMsg.ButtonDefault.Text = DataRowLanguageTexts("TxtOK").ToString
@@ -373,10 +373,10 @@ Partial Public Class FormMain
             End Select
             ' And 768 (&H300) keeps the default-button bits. DefaultButton2 (256) focuses the
             ' second button, and every other value focuses the first.
-            Select Case MyMsgStyle And 768 '&H300
-                Case Is = 0 '0x000
+            Select Case MyMsgStyle And 768
+                Case MsgBoxStyle.DefaultButton1
                     frmMsgBtnFocus = 1
-                Case Is = 256 '&H100 '
+                Case MsgBoxStyle.DefaultButton2
                     frmMsgBtnFocus = 2
                 Case Else
                     frmMsgBtnFocus = 1
@@ -416,7 +416,7 @@ Partial Public Class FormMain
             NotifyIconGomi.BalloonTipTitle = "Zenvirio 8   " & ZenvirioVersion
             NotifyIconGomi.BalloonTipIcon = ToolTipIcon.Info
         Catch ex As Exception
-            ShowError(10, "InitNotifyIcon: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "InitNotifyIcon: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub NotifyIconCerrar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -434,7 +434,7 @@ Partial Public Class FormMain
                 Application.Exit()
             End If
         Catch ex As Exception
-            ShowError(10, "NotifyIconCerrar_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(MsgErrorId.err_codigo, "NotifyIconCerrar_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
     Private Sub NotifyIconGomi_BalloonTipClosed(ByVal sender As Object, ByVal e As System.EventArgs) Handles NotifyIconGomi.BalloonTipClosed

@@ -176,7 +176,7 @@ Partial Public Class FormMain
             FormMain.ButtonHome.BackColor = NavBackColor
 
         Catch ex As Exception
-            ShowError(10, "UpdateGlobalVariablesAndDesignWithThisTheme: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "UpdateGlobalVariablesAndDesignWithThisTheme: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -232,7 +232,7 @@ Partial Public Class FormMain
             DisplayControlOnButtonTimer.Stop()
 
         Catch ex As Exception
-            ShowError(10, "ShowAgainButtonIconAndStopTimer: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ShowAgainButtonIconAndStopTimer: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -376,14 +376,14 @@ Partial Public Class FormMain
                 ' buttonsmax) and the panel has nothing to its right (index_right is 0).
                 If TagButtonToHandle.index = ParentPanel.buttonsmax And ParentPanel.index_right = 0 Then
 
-                    GetNewArea(UseCurrentContainer, 10, True, ParentPanel.Parent, Nothing, False)
+                    GetNewArea(UseCurrentContainer, AreaEnum.AreaNav, True, ParentPanel.Parent, Nothing, False)
 
                 End If
 
             End If
 
         Catch ex As Exception
-            ShowError(10, "ButtonFolder_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonFolder_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -461,7 +461,7 @@ Partial Public Class FormMain
 
                         ' The menu's own area is created from XML_NODE before the tag is filled,
                         ' because the tag needs the new area's parent container name.
-                        Dim PanelMenu = GetNewArea(UseNewContainer, 10, True, Nothing, XML_NODE, True)
+                        Dim PanelMenu = GetNewArea(UseNewContainer, AreaEnum.AreaNav, True, Nothing, XML_NODE, True)
 
                         TagButtonToModify.name = AddMenu
                         TagButtonToModify.Xelement = XML_NODE
@@ -483,7 +483,7 @@ Partial Public Class FormMain
             End If
 
         Catch ex As Exception
-            ShowError(10, "ButtonAddMenu_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonAddMenu_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -525,7 +525,7 @@ Partial Public Class FormMain
             PanelControlKeepOpen = False
 
         Catch ex As Exception
-            ShowError(10, "ButtonModMenu_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonModMenu_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -629,7 +629,7 @@ Partial Public Class FormMain
             End If
 
         Catch ex As Exception
-            ShowError(10, "ButtonDelMenu_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonDelMenu_MouseClick: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
 
     End Sub

@@ -312,7 +312,7 @@ Partial Public Class FormMain
                 End If
             End If
         Catch ex As Exception
-            ShowError(10, "frmMsg_Activated: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "frmMsg_Activated: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 #End Region
@@ -341,7 +341,7 @@ Partial Public Class FormMain
                 Me.ButtonAddMenu_MouseClick(Me.ButtonAddMenu, Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "_Button_MouseClick: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button_MouseClick: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub _Button_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs, Optional ByVal Dragging As Boolean = False)
@@ -406,7 +406,7 @@ Partial Public Class FormMain
             End If
 
         Catch ex As Exception
-            ShowError(10, "_Button_MouseEnter: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button_MouseEnter: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub PrepareAndStartDisplayControlOnButtonTimer(ByRef _ButtonIn As _Button)
@@ -447,7 +447,7 @@ Partial Public Class FormMain
                 ModuleGeneral._ButtonToHandle = _ButtonIn
             End If
         Catch ex As Exception
-            ShowError(10, "PrepareAndStartDisplayControlOnButtonTimer: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "PrepareAndStartDisplayControlOnButtonTimer: " & ex.Message & ControlChars.NewLine & ControlChars.NewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 #End Region

@@ -57,7 +57,7 @@ Partial Public Class FormMain
                 End If
             Next
         Catch ex As Exception
-            ShowError(10, "InitThemesApplyDefaults: " & ex.Message & vbNewLine & vbNewLine &
+            ShowError(MsgErrorId.err_codigo, "InitThemesApplyDefaults: " & ex.Message & vbNewLine & vbNewLine &
                      ex.StackTrace, True, True, False)
         End Try
     End Sub
@@ -450,7 +450,7 @@ Partial Public Class FormMain
             BackgroundWorkerHandShake.WorkerSupportsCancellation = False
 
         Catch ex As Exception
-            ShowError(10, "InitControls: " & ex.Message & vbNewLine & vbNewLine &
+            ShowError(MsgErrorId.err_codigo, "InitControls: " & ex.Message & vbNewLine & vbNewLine &
                      ex.StackTrace, True, True, False)
         End Try
 
@@ -474,7 +474,7 @@ Partial Public Class FormMain
             System.Windows.Forms.Application.Exit()
         Catch ex As Exception
             SplitContainerCenter.ResumeLayout()
-            ShowError(10, "CreatePanelsAndButtons: " & ex.Message & vbNewLine & vbNewLine &
+            ShowError(MsgErrorId.err_codigo, "CreatePanelsAndButtons: " & ex.Message & vbNewLine & vbNewLine &
                      ex.StackTrace, True, True, False)
         End Try
 

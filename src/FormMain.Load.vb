@@ -102,7 +102,7 @@ Partial Public Class FormMain
             xmlProgramas.Add(NewNode)
             Return NewNode
         Catch ex As Exception
-            ShowError(10, "AddDefaultFolder: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "AddDefaultFolder: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
             Return Nothing
         End Try
     End Function
@@ -143,7 +143,7 @@ Partial Public Class FormMain
                 End If
             End If
         Catch ex As Exception
-            ShowError(10, "AddDefaultLink: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "AddDefaultLink: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -250,7 +250,7 @@ Partial Public Class FormMain
             ButtonLang.Visible = True
             HandleVisibilityChanges = OldHandleVisibilityChanges
         Catch ex As Exception
-            ShowError(10, "LoadXMLLanguages: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(MsgErrorId.err_codigo, "LoadXMLLanguages: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
 
@@ -264,7 +264,7 @@ Partial Public Class FormMain
             ProgDataSet.WriteXml(Environment.GetFolderPath(Environment.SpecialFolder.Personal) & "\Norvovia\prog.xml", XmlWriteMode.WriteSchema)
             LoadXMLLanguages()
         Catch ex As Exception
-            ShowError(10, "SetLanguage: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(MsgErrorId.err_codigo, "SetLanguage: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
 
@@ -402,7 +402,7 @@ Partial Public Class FormMain
             ' Archivo de control de ejecucion simultanea de Zenvirio
             If Not IO.File.Exists(MyDocuments & "\Norvovia\doublerun.txt") Then IO.File.Copy(Environment.CurrentDirectory & "\Data\doublerun.txt", MyDocuments & "\Norvovia\doublerun.txt", True)
         Catch ex As Exception
-            ShowError(10, "FindCreateXMLDatos: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
+            ShowError(MsgErrorId.err_codigo, "FindCreateXMLDatos: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, False)
         End Try
     End Sub
 

@@ -33,7 +33,7 @@ Partial Public Class FormMain
             SetBtnDesign(sender, sender.TheBtnType, BtnStyle.StyleDefault)
 
         Catch ex As Exception
-            ShowError(10, "FormMain/_Button_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormMain/_Button_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub OpenProgDoc()
@@ -53,7 +53,7 @@ Partial Public Class FormMain
                 Application.DoEvents()
             Loop
             If ThreadError = True Then
-                ShowError(15, "", False, False, False)
+                ShowError(MsgErrorId.err_open_prog_doc, "", False, False, False)
             Else
                 If CloseMeWhenReStarting = True Then
                     Application.Exit()
@@ -71,7 +71,7 @@ Partial Public Class FormMain
                 End If
             End If
         Catch ex As Exception
-            ShowError(10, "OpenProgDoc: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "OpenProgDoc: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     ''' <summary>
@@ -125,7 +125,7 @@ Partial Public Class FormMain
             End If
             PanelControlKeepOpen = False
         Catch ex As Exception
-            ShowError(10, "ButtonMod_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonMod_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Protected Overrides ReadOnly Property CreateParams() As System.Windows.Forms.CreateParams
@@ -151,7 +151,7 @@ Partial Public Class FormMain
             ' refused.
             e.Effect = DragDropEffects.None
         Catch ex As Exception
-            ShowError(10, "_Button/_Button_DragEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/_Button_DragEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonHome_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonHome.MouseEnter
@@ -166,7 +166,7 @@ Partial Public Class FormMain
             TimerShowMenuRelatedContainers.Interval = DelayShowMenuRelatedContainers
             TimerShowMenuRelatedContainers.Start()
         Catch ex As Exception
-            ShowError(10, "ButtonHome_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonHome_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonHome_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonHome.MouseLeave
@@ -205,7 +205,7 @@ Partial Public Class FormMain
                 PanelControl.Visible = False
             End If
         Catch ex As Exception
-            ShowError(10, "ButtonDel_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonDel_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonAdd_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAdd.MouseEnter
@@ -278,7 +278,7 @@ Partial Public Class FormMain
                             Xe.Add("")
                             With Xe
                                 .SetAttributeValue("index", index)
-                                .SetAttributeValue("type", CByte(1))
+                                .SetAttributeValue("type", CByte(BtnType.BtnNav))
                                 .SetAttributeValue("title", SubName)
                                 .SetAttributeValue("path", AddURL)
                             End With
@@ -307,7 +307,7 @@ Partial Public Class FormMain
             End If
             PanelControlKeepOpen = False
         Catch ex As Exception
-            ShowError(10, "ButtonWWW_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonWWW_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonThemes_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonThemes.Click
@@ -338,7 +338,7 @@ Partial Public Class FormMain
                 Next
             End If
         Catch ex As Exception
-            ShowError(10, "ButtonThemes_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonThemes_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonThemes_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonThemes.MouseEnter
@@ -356,7 +356,7 @@ Partial Public Class FormMain
             HideThemesTimer.Start()
             UpdateGlobalVariablesAndDesignWithThisTheme(CurrentTheme)
         Catch ex As Exception
-            ShowError(10, "ButtonThemes_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonThemes_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonThemes_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonThemes.MouseLeave
@@ -373,7 +373,7 @@ Partial Public Class FormMain
             ' previews it.
             SetThisThemeAsDefault(ThemeTemporaryShown)
         Catch ex As Exception
-            ShowError(10, "BtnTheme_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "BtnTheme_Click: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub BtnTheme_MouseEnter(sender As Object, e As EventArgs)
@@ -389,7 +389,7 @@ Partial Public Class FormMain
             ShowThemeTimer.Interval = DelayShowTheme
             ShowThemeTimer.Start()
         Catch ex As Exception
-            ShowError(10, "BtnTheme_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "BtnTheme_MouseEnter: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub BtnTheme_MouseLeave(ByVal sender As Object, ByVal e As EventArgs)
@@ -407,7 +407,7 @@ Partial Public Class FormMain
             HideThemesTimer.Interval = DelayHideThemes
             HideThemesTimer.Start()
         Catch ex As Exception
-            ShowError(10, "BtnTheme_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "BtnTheme_MouseLeave: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
 End Class

@@ -371,7 +371,7 @@ Partial Public Class FormMain
         Catch ex As Exception
             ' Any failure during the switch is reported with its message and stack trace instead
             ' of leaving the timer tick.
-            ShowError(10, "ShowMenuRelatedContainers: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ShowMenuRelatedContainers: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
 
     End Sub

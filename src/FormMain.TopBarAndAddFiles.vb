@@ -434,7 +434,7 @@ Partial Public Class FormMain
                 BackgroundWorkerAddFiles.RunWorkerAsync(FileDialog.FileNames)
             End If
         Catch ex As Exception
-            ShowError(10, "ButtonAdd_MouseClick: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ButtonAdd_MouseClick: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -468,7 +468,7 @@ Partial Public Class FormMain
 
                 ' The extension is upper-cased and searched for in the list as a substring, e.g.
                 ' "a.png" gives "PNG", which is found.
-                data.IsAnImage = "gif;jpg;bmp;tif;png;".ToUpper.Contains(Mid(EnlaceImg, InStrRev(EnlaceImg, ".") + 1).ToUpper)
+                data.IsAnImage = ImageExtensions.ToUpper.Contains(Mid(EnlaceImg, InStrRev(EnlaceImg, ".") + 1).ToUpper)
 
                 If data.IsAnImage Then
                     data.ImageFileNewName = GetTimeStamp()

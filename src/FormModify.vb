@@ -89,7 +89,7 @@ Public Class FormModify
             DragStarted = False
             FormInitiating = False
         Catch ex As Exception
-            ShowError(10, "FormModify/FormModify_Load: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/FormModify_Load: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -152,7 +152,7 @@ Public Class FormModify
             BtnHoverBackColor.FlatAppearance.MouseOverBackColor = _ButtonToHandleToShow.FlatAppearance.MouseOverBackColor
 
         Catch ex As Exception
-            ShowError(10, "FormModify/InitControls: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/InitControls: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -184,7 +184,7 @@ Public Class FormModify
             Me.Close()
 
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonAnular_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonAnular_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -237,7 +237,7 @@ Public Class FormModify
                 End If
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonGetImgLarge_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonGetImgLarge_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -275,7 +275,7 @@ Public Class FormModify
                                                                                 - InStrRev(TextBoxEnlace.Text, IO.Path.DirectorySeparatorChar) - 1).ToUpper
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonGetPath_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonGetPath_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -311,7 +311,7 @@ Public Class FormModify
                 ButtonDelSmall.Visible = True
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonGetImgSmall_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonGetImgSmall_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -336,7 +336,7 @@ Public Class FormModify
                 ButtonSizeFoto.Visible = False
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonDelLarge_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonDelLarge_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -352,7 +352,7 @@ Public Class FormModify
                 ButtonDelSmall.Visible = False
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonDelSmall_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonDelSmall_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -509,7 +509,7 @@ Public Class FormModify
             Me.Close()
 
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonClose_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonClose_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -547,7 +547,7 @@ Public Class FormModify
                 _ButtonToHandleTag.name_color = String.Format("#{0:X2}{1:X2}{2:X2}", _ButtonToHandleToShow.ForeColor.R, _ButtonToHandleToShow.ForeColor.G, _ButtonToHandleToShow.ForeColor.B)
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonAaRGBText_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonAaRGBText_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -567,7 +567,7 @@ Public Class FormModify
             End If
             _ButtonToHandleTag.name_bold = CheckBoxTextBold.Checked
         Catch ex As Exception
-            ShowError(10, "FormModify/CheckBoxTextBold_CheckedChanged: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/CheckBoxTextBold_CheckedChanged: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -585,7 +585,7 @@ Public Class FormModify
             End If
             _ButtonToHandleTag.name_hide = Not CheckBoxShowText.Checked
         Catch ex As Exception
-            ShowError(10, "FormModify/CheckBoxShowText_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/CheckBoxShowText_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -606,7 +606,7 @@ Public Class FormModify
             _ButtonToHandleTag.DoubleSize = Not _ButtonToHandleTag.DoubleSize
 
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonSizeFoto_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonSizeFoto_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -625,7 +625,7 @@ Public Class FormModify
             ' where it does not apply.
             ButtonSizeFoto.Visible = True
         Catch ex As Exception
-            ShowError(10, "FormModify/UpdateButtonSizeFoto: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/UpdateButtonSizeFoto: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -654,7 +654,7 @@ Public Class FormModify
                 BtnBackColor.FlatAppearance.MouseOverBackColor = ColorDialogRGB.Color
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/BtnBackColor_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/BtnBackColor_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -679,7 +679,7 @@ Public Class FormModify
                 BtnHoverBackColor.FlatAppearance.MouseOverBackColor = ColorDialogRGB.Color
             End If
         Catch ex As Exception
-            ShowError(10, "FormModify/BtnHoverBackColor_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/BtnHoverBackColor_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -740,7 +740,7 @@ Public Class FormModify
             ButtonClose_Click(ButtonClose, New System.EventArgs)
 
         Catch ex As Exception
-            ShowError(10, "FormModify/ButtonToDefault_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModify/ButtonToDefault_Click: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, False, True, False)
         End Try
     End Sub
 

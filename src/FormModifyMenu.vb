@@ -66,7 +66,7 @@ Public Class FormModifyMenu
             ' From here on the checkbox handlers update both the preview and the tag.
             FormInitiating = False
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/FormModify_Load: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/FormModify_Load: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -167,7 +167,7 @@ Public Class FormModifyMenu
             BtnHoverBackColor.FlatAppearance.MouseOverBackColor = _ButtonToHandleToShow.FlatAppearance.MouseOverBackColor
 
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/InitControls: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/InitControls: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -195,7 +195,7 @@ Public Class FormModifyMenu
             Me.Close()
 
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonAnular_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonAnular_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -237,7 +237,7 @@ Public Class FormModifyMenu
                 ButtonDelLarge.Visible = True
             End If
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonGetImgLarge_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonGetImgLarge_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -274,7 +274,7 @@ Public Class FormModifyMenu
 
             End If
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonGetImgSmall_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonGetImgSmall_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -295,7 +295,7 @@ Public Class FormModifyMenu
                 ButtonDelLarge.Visible = False
             End If
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonDelLarge_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonDelLarge_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -315,7 +315,7 @@ Public Class FormModifyMenu
                 ButtonDelSmall.Visible = False
             End If
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonDelSmall_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonDelSmall_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -406,7 +406,7 @@ Public Class FormModifyMenu
             Me.Close()
 
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonClose_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonClose_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -421,7 +421,7 @@ Public Class FormModifyMenu
                 _ButtonToHandleTag.name_color = String.Format("#{0:X2}{1:X2}{2:X2}", _ButtonToHandleToShow.ForeColor.R, _ButtonToHandleToShow.ForeColor.G, _ButtonToHandleToShow.ForeColor.B)
             End If
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonAaRGBText_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonAaRGBText_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -437,7 +437,7 @@ Public Class FormModifyMenu
             If CheckBoxTextBold.Checked Then _ButtonToHandleToShow.Font = New Font(_ButtonToHandleToShow.Font, FontStyle.Bold) Else _ButtonToHandleToShow.Font = New Font(_ButtonToHandleToShow.Font, FontStyle.Regular)
             _ButtonToHandleTag.name_bold = CheckBoxTextBold.Checked
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/CheckBoxTextBold_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/CheckBoxTextBold_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -448,7 +448,7 @@ Public Class FormModifyMenu
             If CheckBoxShowText.Checked Then _ButtonToHandleToShow.Text = TextBoxName.Text Else _ButtonToHandleToShow.Text = ""
             _ButtonToHandleTag.name_hide = Not CheckBoxShowText.Checked
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/CheckBoxShowText_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/CheckBoxShowText_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -465,7 +465,7 @@ Public Class FormModifyMenu
                 BtnBackColor.FlatAppearance.MouseOverBackColor = ColorDialogRGB.Color
             End If
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/BtnBackColor_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/BtnBackColor_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub BtnBackColor_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnBackColor.MouseEnter
@@ -489,7 +489,7 @@ Public Class FormModifyMenu
                 BtnHoverBackColor.FlatAppearance.MouseOverBackColor = ColorDialogRGB.Color
             End If
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/BtnHoverBackColor_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/BtnHoverBackColor_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub BtnHoverBackColor_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnHoverBackColor.MouseEnter
@@ -534,7 +534,7 @@ Public Class FormModifyMenu
             SetDefault = True
             ButtonClose_Click(ButtonClose, New EventArgs)
         Catch ex As Exception
-            ShowError(10, "FormModifyMenu/ButtonToDefault_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormModifyMenu/ButtonToDefault_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 

@@ -142,7 +142,7 @@ Partial Public Class FormThemeEditor
         Catch ex As Exception
             ' Errors are reported with the method name and stack trace and then swallowed. Steps
             ' done before the failure stay applied and later panels keep their old look.
-            ShowError(10, "FormThemeEditor/SetButtonsCustomProperties: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/SetButtonsCustomProperties: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -176,7 +176,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnNavBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnNavBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -221,7 +221,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnNavFillerBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnNavFillerBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -258,7 +258,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnNavFillerBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnNavFillerBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -293,7 +293,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnNavFillerHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnNavFillerHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -329,7 +329,7 @@ Partial Public Class FormThemeEditor
                                  Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnMenuBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnMenuBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -366,7 +366,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnNavHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnNavHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -405,7 +405,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnMenuFillerBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnMenuFillerBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -440,7 +440,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnMenuFillerHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnMenuFillerHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -476,7 +476,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnMenuFillerBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnMenuFillerBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -512,7 +512,7 @@ Partial Public Class FormThemeEditor
                                           Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnMenuHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnMenuHoverBackgroundC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 

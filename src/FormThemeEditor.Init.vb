@@ -27,7 +27,7 @@ Partial Public Class FormThemeEditor
             DragStarted = False
 
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/FormThemeEditor_Load: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/FormThemeEditor_Load: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -78,7 +78,7 @@ Partial Public Class FormThemeEditor
             End If
 
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/SetFormDesign: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/SetFormDesign: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -262,7 +262,7 @@ Partial Public Class FormThemeEditor
             Me.Height = PanelContent.Top + BtnMenuBackgroundC.Top + BtnMenuBackgroundC.Height + 46
 
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/InitControls: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/InitControls: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -296,7 +296,7 @@ Partial Public Class FormThemeEditor
                 If TextColor <> Color.Empty Then .ForeColor = TextColor
             End With
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/SetButtonCustomProperties: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/SetButtonCustomProperties: " + ex.Message + vbCrLf + vbCrLf + ex.StackTrace, False, True, False)
         End Try
 
     End Sub

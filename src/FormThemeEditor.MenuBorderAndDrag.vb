@@ -30,7 +30,7 @@ Partial Public Class FormThemeEditor
                 SetButtonCustomProperties(PanelMenu.Controls(0), MenuBackColor, MenuHoverBackColor, False, Color.Transparent, 0.0F, Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/UseBtnMenuBorderC_CheckedChanged: " & ex.Message & vbCrLf & vbCrLf _
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/UseBtnMenuBorderC_CheckedChanged: " & ex.Message & vbCrLf & vbCrLf _
                       & ex.StackTrace, False, True, False)
         End Try
     End Sub

@@ -37,7 +37,7 @@ Partial Public Class FormThemeEditor
                 _Button.ForeColor = NavTextColor
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonAaRGBNav_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAaRGBNav_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonAaRGBNav_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonAaRGBNav.MouseEnter
@@ -61,7 +61,7 @@ Partial Public Class FormThemeEditor
                 _Button.ForeColor = MenuTextColor
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonAaRGBMenu_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAaRGBMenu_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonAaRGBMenu_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonAaRGBMenu.MouseEnter
@@ -86,7 +86,7 @@ Partial Public Class FormThemeEditor
             Close()
         Catch ex As Exception
             IgnoreEventsDueToSoftwareActions = False
-            ShowError(10, "FormThemeEditor/ButtonClose_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonClose_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonClose_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonClose.MouseEnter
@@ -106,7 +106,7 @@ Partial Public Class FormThemeEditor
             FormMain.InitThemesApplyDefaults(False)
             Close()
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonAnular_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAnular_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub ButtonAnular_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles ButtonAnular.MouseEnter
@@ -151,7 +151,7 @@ Partial Public Class FormThemeEditor
             IgnoreEventsDueToSoftwareActions = False
         Catch ex As Exception
             IgnoreEventsDueToSoftwareActions = False
-            ShowError(10, "FormThemeEditor/ButtonFondoRGB_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonFondoRGB_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -208,7 +208,7 @@ Partial Public Class FormThemeEditor
             ' ignoring the user.
             IgnoreEventsDueToSoftwareActions = False
 
-            ShowError(10, "FormThemeEditor/CheckBoxFondoImg_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/CheckBoxFondoImg_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -246,7 +246,7 @@ Partial Public Class FormThemeEditor
         Catch ex As Exception
             IgnoreEventsDueToSoftwareActions = False
 
-            ShowError(10, "FormThemeEditor/CheckBoxFondoRGB_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/CheckBoxFondoRGB_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -298,7 +298,7 @@ Partial Public Class FormThemeEditor
             LabelTitel.Top = PanelNavegar.Top - LabelTitel.Height
 
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonAaTitel_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAaTitel_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -328,7 +328,7 @@ Partial Public Class FormThemeEditor
             End If
 
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonAaRGBTitel_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAaRGBTitel_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
 
     End Sub
@@ -364,7 +364,7 @@ Partial Public Class FormThemeEditor
                 SetButtonCustomProperties(CType(PanelNavegar.Controls.Item(0), _Button), NavBackColor, NavHoverBackColor, UseNavBorderColor, NavBorderColor, 0.0F, Nothing)
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnNavBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnNavBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub BtnNavBorderC_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles BtnNavBorderC.MouseEnter
@@ -396,7 +396,7 @@ Partial Public Class FormThemeEditor
             End If
 
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/BtnMenuBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/BtnMenuBorderC_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub BtnMenuBorderC_MouseEnter(ByVal sender As Object, ByVal e As EventArgs) Handles BtnMenuBorderC.MouseEnter
@@ -441,7 +441,7 @@ Partial Public Class FormThemeEditor
 
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/UseBtnNavBorderC_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/UseBtnNavBorderC_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -475,7 +475,7 @@ Partial Public Class FormThemeEditor
 
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/UseBtnNavFillerBorderC_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/UseBtnNavFillerBorderC_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -509,7 +509,7 @@ Partial Public Class FormThemeEditor
 
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/UseBtnMenuFillerBorderC_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/UseBtnMenuFillerBorderC_CheckedChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
 
     End Sub

@@ -72,7 +72,7 @@ Partial Public Class FormThemeEditor
                 If SaveXML Then SaveXMLThemes()
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/UpdateXMLThemes: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/UpdateXMLThemes: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -127,7 +127,7 @@ Partial Public Class FormThemeEditor
             IgnoreEventsDueToSoftwareActions = False
             PreventForrestDeletion()
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ComboBoxThemes_SelectedIndexChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ComboBoxThemes_SelectedIndexChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -190,7 +190,7 @@ Partial Public Class FormThemeEditor
                 End If
             End If
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/HandleComboBoxThemesSelectedIndexChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/HandleComboBoxThemesSelectedIndexChanged: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -224,7 +224,7 @@ Partial Public Class FormThemeEditor
             End With
             OpenFD.Dispose()
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonThemeImg_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonThemeImg_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -295,7 +295,7 @@ Partial Public Class FormThemeEditor
             IgnoreEventsDueToSoftwareActions = False
         Catch ex As Exception
             IgnoreEventsDueToSoftwareActions = False
-            ShowError(10, "FormThemeEditor/ButtonAddTheme_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAddTheme_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -342,7 +342,7 @@ Partial Public Class FormThemeEditor
             End If
             PreventForrestDeletion()
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonDeleteTheme_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonDeleteTheme_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -391,7 +391,7 @@ Partial Public Class FormThemeEditor
             IgnoreEventsDueToSoftwareActions = False
         Catch ex As Exception
             IgnoreEventsDueToSoftwareActions = False
-            ShowError(10, "FormThemeEditor/ButtonFondoImg_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonFondoImg_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -434,7 +434,7 @@ Partial Public Class FormThemeEditor
             ' size is in points.
             BtnNav.Font = New Font(BtnNav.Font.FontFamily.Name, NavTextSize)
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonAaNav_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAaNav_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -476,7 +476,7 @@ Partial Public Class FormThemeEditor
             ThemeWorkingOn.MenuTextSize = MenuTextSize
             BtnMenu.Font = New Font(BtnMenu.Font.FontFamily.Name, MenuTextSize)
         Catch ex As Exception
-            ShowError(10, "FormThemeEditor/ButtonAaMenu_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "FormThemeEditor/ButtonAaMenu_Click: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 

@@ -18,7 +18,7 @@ Module ModuleComun
         Catch ex As Exception
             ' A failure to load the program list ends the application, reports it, and offers the
             ' security copy.
-            ShowError(10, "ModuleComun/LoadXML: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, True)
+            ShowError(MsgErrorId.err_codigo, "ModuleComun/LoadXML: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True, True)
         End Try
     End Sub
     ''' <summary>
@@ -30,7 +30,7 @@ Module ModuleComun
             xmlTree.Save(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\Norvovia\datos.xml")
         Catch ex As Exception
             ' A failed save is reported and also ends the application.
-            ShowError(10, "ModuleComun/SaveXML: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True)
+            ShowError(MsgErrorId.err_codigo, "ModuleComun/SaveXML: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True)
         End Try
     End Sub
     ''' <summary>
@@ -48,7 +48,7 @@ Module ModuleComun
             FormMain.ThemesDataSet.Clear()
             FormMain.ThemesDataSet.ReadXml(MyDocuments & "\Norvovia\themes\themes.xml")
         Catch ex As Exception
-            ShowError(10, "ModuleComun/LoadXMLThemes: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True)
+            ShowError(MsgErrorId.err_codigo, "ModuleComun/LoadXMLThemes: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True)
         End Try
     End Sub
     ''' <summary>
@@ -65,7 +65,7 @@ Module ModuleComun
             FormMain.ThemesDataSet.Reset()
             FormMain.ThemesDataSet.ReadXml(MyDocuments & "\Norvovia\themes\themes.xml")
         Catch ex As Exception
-            ShowError(10, "ModuleComun/SaveXMLThemes: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True)
+            ShowError(MsgErrorId.err_codigo, "ModuleComun/SaveXMLThemes: " & ex.Message & vbCrLf & vbCrLf & ex.StackTrace, True, True)
         End Try
     End Sub
 #End Region

@@ -447,7 +447,7 @@ Public Module ModuleGeneral
             Return ButtonTagLocal
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/GetButtonTag: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, True, True, False)
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/GetButtonTag: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, True, True, False)
             ' For a structure, Return Nothing gives a zero-filled tag, not a null reference.
             Return Nothing
         End Try
@@ -568,7 +568,7 @@ Public Module ModuleGeneral
             Return NewPanel
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/GetNewArea: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, True, True, False)
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/GetNewArea: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, True, True, False)
             Return Nothing
         End Try
     End Function
@@ -786,7 +786,7 @@ Public Module ModuleGeneral
             End Select
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/SetBtnDesign: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/SetBtnDesign: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -926,9 +926,9 @@ Public Module ModuleGeneral
                     If ButtonDragging.doublebutton Then
                         ' For a double drag the cell to the right is found by name, InButton's
                         ' index plus 1.
-                        SetDragInsertAboveImg(CType(True, Boolean), InButton, InButton.Parent.Controls.Item((CType(InButton.Name, Integer) + 1).ToString))
+                        SetDragInsertAboveImg(BtnSizeDouble, InButton, InButton.Parent.Controls.Item((CType(InButton.Name, Integer) + 1).ToString))
                     Else
-                        SetDragInsertAboveImg(CType(False, Boolean), InButton)
+                        SetDragInsertAboveImg(BtnSizeSingle, InButton)
                     End If
                 End If
             Else
@@ -936,7 +936,7 @@ Public Module ModuleGeneral
             End If
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/SetDragInsertIndicators: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/SetDragInsertIndicators: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -996,7 +996,7 @@ Public Module ModuleGeneral
             End If
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/SetDragInsertLeftImg: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/SetDragInsertLeftImg: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -1141,7 +1141,7 @@ Public Module ModuleGeneral
             FormMain.CurrentTheme = NewTheme
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/SetThisThemeAsDefault: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/SetThisThemeAsDefault: " + ex.Message + ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -1373,7 +1373,7 @@ Public Module ModuleGeneral
             Return Result
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/CanPushDown: " + ex.Message + _
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/CanPushDown: " + ex.Message + _
                       ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
             ' Any failure, such as a control under a key that is not a _Button, counts as no room.
             Return False
@@ -1598,7 +1598,7 @@ Public Module ModuleGeneral
             End If
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/DropButtonHereAndMoveRight: " + ex.Message + _
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/DropButtonHereAndMoveRight: " + ex.Message + _
                       ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub
@@ -1860,7 +1860,7 @@ Public Module ModuleGeneral
             End If
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/DropButtonHereAndMoveDown: " + ex.Message + _
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/DropButtonHereAndMoveDown: " + ex.Message + _
                       ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub
@@ -1912,7 +1912,7 @@ Public Module ModuleGeneral
             End If
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/MenuShiftLeft: " + ex.Message + _
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/MenuShiftLeft: " + ex.Message + _
                       ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub
@@ -2089,7 +2089,7 @@ Public Module ModuleGeneral
             MenuContainer.Dispose()
 
         Catch ex As Exception
-            ShowError(10, "ModuleGeneral/RemoveMenuContainer: " + ex.Message + _
+            ShowError(MsgErrorId.err_codigo, "ModuleGeneral/RemoveMenuContainer: " + ex.Message + _
                       ControlChars.NewLine + ControlChars.NewLine + ex.StackTrace, False, True, False)
         End Try
     End Sub

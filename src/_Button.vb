@@ -198,7 +198,7 @@ Public Class _Button
         Catch ex As Exception
             ' Failures are reported and not rethrown, so the button still exists with whatever was
             ' set before the error.
-            ShowError(10, "_Button New: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, True)
+            ShowError(MsgErrorId.err_codigo, "_Button New: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, True)
         End Try
     End Sub
     ''' <summary>
@@ -275,7 +275,7 @@ Public Class _Button
             End Select
             Location = New Point(NewButtonLeft, NewButtonTop)
         Catch ex As Exception
-            ShowError(10, "_Button SetSizeLocation: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button SetSizeLocation: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Public Sub SetNewButtonLocationUpdateXML(ByVal NewIndex As Integer, ByRef MaybeNewArea As _Panel)
@@ -308,7 +308,7 @@ Public Class _Button
                 Tag = ButtonTag
                 Visible = True
             Catch ex As Exception
-                ShowError(10, "_Button SetNewButtonLocationUpdateXML: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+                ShowError(MsgErrorId.err_codigo, "_Button SetNewButtonLocationUpdateXML: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
             End Try
         End With
     End Sub
@@ -362,7 +362,7 @@ Public Class _Button
             SaveXML()
             actualpanel_iN_parent.Refresh()
         Catch ex As Exception
-            ShowError(10, "_Button/_Button_Dragdrop: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/_Button_Dragdrop: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub _Button_DragEnter(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles Me.DragEnter
@@ -454,7 +454,7 @@ Public Class _Button
                 End If
             End If
         Catch ex As Exception
-            ShowError(10, "_Button/_Button_DragEnter: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/_Button_DragEnter: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub _Button_DragOver(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles Me.DragOver
@@ -499,7 +499,7 @@ Public Class _Button
             ButtonDragging.Location = New Point(MousePosic.X + 10, MousePosic.Y + 10)
             ScrollUpdate(ButtonDraggingFromArea.Parent)
         Catch ex As Exception
-            ShowError(10, "_Button/_Button_DragOver: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/_Button_DragOver: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     ''' <summary>
@@ -513,7 +513,7 @@ Public Class _Button
             ButtonDraggingInArea = False
             FormMain._Button_MouseLeave(sender, New EventArgs)
         Catch ex As Exception
-            ShowError(10, "_Button/_Button_DragLeave: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/_Button_DragLeave: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
     Private Sub _Button_QueryContinueDrag(sender As Object, e As System.Windows.Forms.QueryContinueDragEventArgs) Handles Me.QueryContinueDrag
@@ -558,7 +558,7 @@ Public Class _Button
                 _Button_MouseUp(sender, New System.Windows.Forms.MouseEventArgs(Control.MouseButtons, 0, MousePosition.X, MousePosition.Y, 0))
             End If
         Catch ex As Exception
-            ShowError(10, "_Button/_Button_QueryContinueDrag: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/_Button_QueryContinueDrag: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -709,7 +709,7 @@ Public Class _Button
 
         Catch ex As Exception
             wasteofmemory = Nothing
-            ShowError(10, "_Button/MouseMove: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/MouseMove: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -736,7 +736,7 @@ Public Class _Button
             DragInicio = False
 
         Catch ex As Exception
-            ShowError(10, "_Button/MouseUp: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/MouseUp: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
@@ -768,7 +768,7 @@ Public Class _Button
                 ButtonDragFiller2 = Nothing
             End If
         Catch ex As Exception
-            ShowError(10, "_Button/AddFillersInDragStartArea: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
+            ShowError(MsgErrorId.err_codigo, "_Button/AddFillersInDragStartArea: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
 
