@@ -8,7 +8,7 @@ Public Class FormInputBox
     Public DragStarted As Boolean = False
     Public DragFormPos As Point
 
-    Private Sub FormMsgBox_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub FormInputBox_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
 
             DragMayStart = False

@@ -20,7 +20,7 @@ Partial Public Class FormMain
         Dim MyStruc As New ButtonTagStructure
         Dim BackTrackMenuButton As _Button = Nothing
         Dim CurrentNavs As _Panel = Nothing
-        Dim CurrentNavs_ As _Panel = Nothing
+        Dim ChildNavs As _Panel = Nothing
         Dim CurrentMenus As _Panel = Nothing
         Dim NewBtnMenuSet As ButtonTagStructure
 
@@ -42,35 +42,35 @@ Partial Public Class FormMain
             ' Both arrays are sized from Nodes.Count. A node that is no element, or has no "path"
             ' attribute, sorts as an item without a path.
             Dim myChildren(inXmlNode.Nodes.Count - 1) As System.Xml.Linq.XNode
-            Dim myIndeX(inXmlNode.Nodes.Count - 1) As Integer
+            Dim myIndex(inXmlNode.Nodes.Count - 1) As Integer
             Dim W As Integer = 0
-            Dim Zz As Integer = 0
+            Dim PathIndex As Integer = 0
             ' Items with a path but no "index" are numbered 0, 1, 2… in document order. Items
             ' without a path and without "index" start at -100000, so they sort ahead of them.
             ' Example: A (path), B (no path), C (path, index="5") get the keys 0, -100000 and 5,
             ' so the order is B, A, C.
-            Dim NWithPathIndex As Integer = -100000
+            Dim NoPathIndex As Integer = -100000
             For Each H_Child As System.Xml.Linq.XNode In inXmlNode.Nodes
                 myChildren(W) = H_Child
                 If CStr(TryCast(H_Child, XElement)?.Attribute("path")) <> "" Then
                     If IsNothing(CType(H_Child, XElement).Attribute("index")) Then
-                        myIndeX(W) = Zz
-                        Zz += 1
+                        myIndex(W) = PathIndex
+                        PathIndex += 1
                     Else
-                        myIndeX(W) = CType(CType(H_Child, XElement).Attribute("index"), Integer)
+                        myIndex(W) = CType(CType(H_Child, XElement).Attribute("index"), Integer)
                     End If
                 Else
                     If IsNothing(TryCast(H_Child, XElement)?.Attribute("index")) Then
-                        myIndeX(W) = NWithPathIndex
-                        NWithPathIndex += 1
+                        myIndex(W) = NoPathIndex
+                        NoPathIndex += 1
                     Else
-                        myIndeX(W) = CType(CType(H_Child, XElement).Attribute("index"), Integer)
+                        myIndex(W) = CType(CType(H_Child, XElement).Attribute("index"), Integer)
                     End If
                 End If
                 W += 1
             Next
             'Finally, called the sort function
-            Array.Sort(myIndeX, myChildren)
+            Array.Sort(myIndex, myChildren)
             If Not ProgressBarOverruled And myChildren.Length > 1 Then
                 ProgressIndex = 0
                 ' VB "/" is floating-point division. With 4 children each step is 25, and the bar
@@ -209,8 +209,8 @@ Partial Public Class FormMain
                                                 End If
                                             Else
                                                 '.................ADD NEW NAV BUTTON.................
-                                                CurrentNavs_ = GetNewArea(UseNewContainer, AreaEnum.AreaNav, True, Nothing, MyStruc.Xelement, False)
-                                                MyStruc.Container_Navs_Name = CurrentNavs_.Parent.Name
+                                                ChildNavs = GetNewArea(UseNewContainer, AreaEnum.AreaNav, True, Nothing, MyStruc.Xelement, False)
+                                                MyStruc.Container_Navs_Name = ChildNavs.Parent.Name
                                                 CurrentMenus = CurrentMenus.InsertButton(MyStruc, BackTrackMenuButton)
                                             End If
                                         Case AreaEnum.AreaNav

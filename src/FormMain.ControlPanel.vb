@@ -461,14 +461,14 @@ Partial Public Class FormMain
 
                         ' The menu's own area is created from XML_NODE before the tag is filled,
                         ' because the tag needs the new area's parent container name.
-                        Dim PanelMenu = GetNewArea(UseNewContainer, AreaEnum.AreaNav, True, Nothing, XML_NODE, True)
+                        Dim MenuNavArea = GetNewArea(UseNewContainer, AreaEnum.AreaNav, True, Nothing, XML_NODE, True)
 
                         TagButtonToModify.name = AddMenu
                         TagButtonToModify.Xelement = XML_NODE
                         TagButtonToModify.ChildAreasGenerated = False
                         ' Stored so that deleting this menu can find its container again by name
                         ' in SplitContainerCenter.Panel1.
-                        TagButtonToModify.Container_Navs_Name = PanelMenu.Parent.Name  'THE PARENT CONTAINER OF THE BUTTON PANEL
+                        TagButtonToModify.Container_Navs_Name = MenuNavArea.Parent.Name  'THE PARENT CONTAINER OF THE BUTTON PANEL
                         _ButtonToHandle = New _Button(TagButtonToModify)
 
                         ParentPanel.Controls.Add(_ButtonToHandle)

@@ -309,21 +309,21 @@ Partial Public Class FormMain
                         ' Se copian las imágenes
                         FromPathFolder = DocumentsPath & "\ZenvirioLight\imgs"
                         Dim FromPathLenght As Integer = FromPathFolder.Length
-                        Dim WidthDirs() As String = System.IO.Directory.GetFiles(FromPathFolder, "*.*")
+                        Dim FoundFiles() As String = System.IO.Directory.GetFiles(FromPathFolder, "*.*")
                         Dim FileName As String = ""
-                        For Each FoundDir As String In WidthDirs
+                        For Each FoundFile As String In FoundFiles
                             ' GetFiles returns full paths of top-level files only. Cutting the
                             ' folder length plus one separator leaves just the file name. Existing
                             ' files of the same name are overwritten.
-                            FileName = FoundDir.Substring(FromPathLenght + 1)
+                            FileName = FoundFile.Substring(FromPathLenght + 1)
                             IO.File.Copy(IO.Path.Combine(FromPathFolder, FileName), IO.Path.Combine(DocumentsPath & "\Norvovia\imgs", FileName), True)
                         Next
                         ' Se copian los temas
                         FromPathFolder = DocumentsPath & "\ZenvirioLight\themes"
                         FromPathLenght = FromPathFolder.Length
-                        WidthDirs = System.IO.Directory.GetFiles(FromPathFolder, "*.*")
-                        For Each FoundDir As String In WidthDirs
-                            FileName = FoundDir.Substring(FromPathLenght + 1)
+                        FoundFiles = System.IO.Directory.GetFiles(FromPathFolder, "*.*")
+                        For Each FoundFile As String In FoundFiles
+                            FileName = FoundFile.Substring(FromPathLenght + 1)
                             IO.File.Copy(IO.Path.Combine(FromPathFolder, FileName), IO.Path.Combine(DocumentsPath & "\Norvovia\themes", FileName), True)
                         Next
 

@@ -327,9 +327,9 @@ Partial Public Class FormMain
     ''' Raising is turned off first, so a burst of Changed events for one access reshows the form
     ''' only once. It is turned back on when the form is hidden again.
     ''' </summary>
-    Private Sub ProgXMLwatcherOnChanged(source As Object, e As FileSystemEventArgs)
+    Private Sub DoubleRunWatcherOnChanged(source As Object, e As FileSystemEventArgs)
         Try
-            ProgXMLwatcher.EnableRaisingEvents = False
+            DoubleRunWatcher.EnableRaisingEvents = False
             If Me.InvokeRequired Then
                 ' FileSystemWatcher raises Changed on a thread-pool thread, hence the Invoke.
                 Me.Invoke(Sub() Me.Visible = True)
@@ -347,18 +347,18 @@ Partial Public Class FormMain
     ''' </summary>
     Protected Sub InitReshowWhenNewNorvoviaProcessStarted()
         Try
-            If Not IsNothing(ProgXMLwatcher) Then ProgXMLwatcher.EnableRaisingEvents = False
+            If Not IsNothing(DoubleRunWatcher) Then DoubleRunWatcher.EnableRaisingEvents = False
 
-            If IsNothing(ProgXMLwatcher) Then
-                ProgXMLwatcher = New FileSystemWatcher()
-                ProgXMLwatcher.EnableRaisingEvents = False
-                ProgXMLwatcher.Path = (MyDocuments + "\Norvovia\").Replace("\"c, IO.Path.DirectorySeparatorChar)
-                ProgXMLwatcher.NotifyFilter = NotifyFilters.LastAccess
-                ProgXMLwatcher.Filter = "doublerun.txt"
-                AddHandler ProgXMLwatcher.Changed, AddressOf ProgXMLwatcherOnChanged
+            If IsNothing(DoubleRunWatcher) Then
+                DoubleRunWatcher = New FileSystemWatcher()
+                DoubleRunWatcher.EnableRaisingEvents = False
+                DoubleRunWatcher.Path = (MyDocuments + "\Norvovia\").Replace("\"c, IO.Path.DirectorySeparatorChar)
+                DoubleRunWatcher.NotifyFilter = NotifyFilters.LastAccess
+                DoubleRunWatcher.Filter = "doublerun.txt"
+                AddHandler DoubleRunWatcher.Changed, AddressOf DoubleRunWatcherOnChanged
             End If
 
-            ProgXMLwatcher.EnableRaisingEvents = True
+            DoubleRunWatcher.EnableRaisingEvents = True
         Catch ex As Exception
 
         End Try
@@ -371,8 +371,8 @@ Partial Public Class FormMain
 
                 ' Once visible, watching stops until the next hide.
                 If (Me.Visible) Then
-                    If (Not IsNothing(ProgXMLwatcher)) Then
-                        ProgXMLwatcher.EnableRaisingEvents = False
+                    If (Not IsNothing(DoubleRunWatcher)) Then
+                        DoubleRunWatcher.EnableRaisingEvents = False
                     End If
                 Else
                     ' --- calling zenvirio or alternate multiple to open --- tell me if I'm double clicked..

@@ -55,7 +55,7 @@ Partial Public Class FormMain
     ''' is called.
     ''' </summary>
     Private MyProgressBar As New MBGlassStyleProgressBar.MBProgressBar
-    Private ProgXMLwatcher As FileSystemWatcher
+    Private DoubleRunWatcher As FileSystemWatcher
     Private ScrollStartY As Integer
     Private InitScrollNav As Boolean = True
     Private ButtonNextFreeIndex As Integer = 1

@@ -11,16 +11,16 @@ Partial Public Class FormThemeEditor
             Dim XmlEleThemeDefault As System.Xml.Linq.XElement
             ' Stays False when no theme element has ThemeWorkingOn's Id; then nothing is changed
             ' and nothing is saved.
-            Dim Counter As Boolean = False
+            Dim ThemeFound As Boolean = False
             For Each XmlEleTheme As System.Xml.Linq.XElement In xmlThemes.Root.Elements()
                 If XmlEleTheme.Element("Id").Value = ThemeWorkingOn.Id Then
                     XmlEleThemeDefault = XmlEleTheme
-                    Counter = True
+                    ThemeFound = True
                     Exit For
                 End If
             Next
 
-            If Counter Then
+            If ThemeFound Then
                 ' Exactly one theme ends up with Default set: every flag is cleared first, then
                 ' the working theme's flag is set below.
                 For Each XmlEleTheme As System.Xml.Linq.XElement In xmlThemes.Root.Elements()
@@ -238,43 +238,43 @@ Partial Public Class FormThemeEditor
 
     Private Sub ButtonAddTheme_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAddTheme.Click
         Try
-            Dim XmlEleThemeDefault, XmlEleThemeNew As Xml.Linq.XElement
-            XmlEleThemeDefault = Nothing
-            Dim finded As Boolean = False
+            Dim XmlEleThemeNew As Xml.Linq.XElement
+            XmlEleThemeNew = Nothing
+            Dim TemplateFound As Boolean = False
             IgnoreEventsDueToSoftwareActions = True
             For Each XmlEleTheme As Xml.Linq.XElement In xmlThemes.Root.Elements()
                 If XmlEleTheme.Element("Id").Value = "0" Then
                     ' The XElement constructor makes a deep copy, so the edits below leave the Id
                     ' 0 template untouched.
-                    XmlEleThemeDefault = New Xml.Linq.XElement(XmlEleTheme)
+                    XmlEleThemeNew = New Xml.Linq.XElement(XmlEleTheme)
                     ' The new theme's Id and its first name are the same timestamp.
-                    XmlEleThemeDefault.Element("Id").Value = ModuleComun.GetTimeStamp()
-                    XmlEleThemeDefault.Element("Name").Value = XmlEleThemeDefault.Element("Id").Value
+                    XmlEleThemeNew.Element("Id").Value = ModuleComun.GetTimeStamp()
+                    XmlEleThemeNew.Element("Name").Value = XmlEleThemeNew.Element("Id").Value
                     Dim PathVal As String
                     PathVal = ModuleComun.GetTimeStamp()
-                    PathVal += Mid(XmlEleThemeDefault.Element("Icon").Value, InStrRev(XmlEleThemeDefault.Element("Icon").Value, "."))
+                    PathVal += Mid(XmlEleThemeNew.Element("Icon").Value, InStrRev(XmlEleThemeNew.Element("Icon").Value, "."))
                     ' The icon and background files are copied under new timestamp names, so the
                     ' new theme refers to its own files rather than the template's. If either name
                     ' lacks a dot, Mid throws before the theme is added.
-                    FileIO.FileSystem.CopyFile(MyDocuments & "\Norvovia\themes\" & XmlEleThemeDefault.Element("Icon").Value, MyDocuments & "\Norvovia\themes\" & PathVal)
-                    XmlEleThemeDefault.Element("Icon").Value = PathVal
+                    FileIO.FileSystem.CopyFile(MyDocuments & "\Norvovia\themes\" & XmlEleThemeNew.Element("Icon").Value, MyDocuments & "\Norvovia\themes\" & PathVal)
+                    XmlEleThemeNew.Element("Icon").Value = PathVal
 
                     PathVal = ModuleComun.GetTimeStamp()
-                    PathVal += Mid(XmlEleThemeDefault.Element("BackgroundImg").Value, InStrRev(XmlEleThemeDefault.Element("BackgroundImg").Value, "."))
-                    FileIO.FileSystem.CopyFile(MyDocuments & "\Norvovia\themes\" & XmlEleThemeDefault.Element("BackgroundImg").Value, MyDocuments & "\Norvovia\themes\" & PathVal)
-                    XmlEleThemeDefault.Element("BackgroundImg").Value = PathVal
+                    PathVal += Mid(XmlEleThemeNew.Element("BackgroundImg").Value, InStrRev(XmlEleThemeNew.Element("BackgroundImg").Value, "."))
+                    FileIO.FileSystem.CopyFile(MyDocuments & "\Norvovia\themes\" & XmlEleThemeNew.Element("BackgroundImg").Value, MyDocuments & "\Norvovia\themes\" & PathVal)
+                    XmlEleThemeNew.Element("BackgroundImg").Value = PathVal
 
-                    xmlThemes.Root.Add(XmlEleThemeDefault)
+                    xmlThemes.Root.Add(XmlEleThemeNew)
                     SaveXMLThemes()
-                    finded = True
+                    TemplateFound = True
                     ' Only the first Id 0 theme is copied; if there is none, nothing is added.
                     Exit For
                 End If
             Next
 
-            If finded Then
+            If TemplateFound Then
                 Dim NewBtn As Button
-                NewBtn = CreateThemeButton(XmlEleThemeDefault)
+                NewBtn = CreateThemeButton(XmlEleThemeNew)
                 If Not IsNothing(NewBtn) Then
                     FormMain.FlowLayoutPanelThemes.Controls.Add(NewBtn)
                     ComboBoxThemes.DataSource = Nothing
@@ -287,7 +287,7 @@ Partial Public Class FormThemeEditor
                     ComboBoxThemes.ValueMember = "Id"
                     ' The event handler returns early while the flag is set, so the new theme is
                     ' loaded by the direct call below.
-                    ComboBoxThemes.SelectedValue = XmlEleThemeDefault.Element("Id").Value
+                    ComboBoxThemes.SelectedValue = XmlEleThemeNew.Element("Id").Value
                     HandleComboBoxThemesSelectedIndexChanged()
                 End If
             End If

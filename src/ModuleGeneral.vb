@@ -1642,16 +1642,16 @@ Public Module ModuleGeneral
             Dim ButtonAtRight As _Button
             Dim ButtonAtBelow As _Button
             Dim LocationButtonAtLocation As LocationButtonInfo
-            Dim LocationButtonAtBelow As LocationButtonInfo
+            Dim LocationButtonAtRight As LocationButtonInfo
 
             LocationButtonAtLocation = GetLocationButtonInfo(AreaToUpdate, Location)
 
             ' In the rightmost column the right-hand cell belongs to the next row, so it is
             ' treated as absent.
             If Location Mod AreaNavColumns = 0 Then
-                LocationButtonAtBelow = LocationButtonInfo.None
+                LocationButtonAtRight = LocationButtonInfo.None
             Else
-                LocationButtonAtBelow = GetLocationButtonInfo(AreaToUpdate, Location + 1)
+                LocationButtonAtRight = GetLocationButtonInfo(AreaToUpdate, Location + 1)
             End If
 
 
@@ -1659,12 +1659,12 @@ Public Module ModuleGeneral
                 Select Case LocationButtonAtLocation
 
                     Case LocationButtonInfo.FillerButton
-                        If LocationButtonAtBelow = LocationButtonInfo.FillerButton Then
+                        If LocationButtonAtRight = LocationButtonInfo.FillerButton Then
                             AreaToUpdate.Controls.RemoveByKey(Location.ToString)
                             AreaToUpdate.Controls.RemoveByKey((Location + 1).ToString)
                             ButtonToDrop.SetNewButtonLocationUpdateXML(Location, AreaToUpdate)
 
-                        ElseIf LocationButtonAtBelow = LocationButtonInfo.SingleButton Then
+                        ElseIf LocationButtonAtRight = LocationButtonInfo.SingleButton Then
                             AreaToUpdate.Controls.RemoveByKey(Location.ToString)
                             ButtonAtBelow = CType(AreaToUpdate.Controls.Item((Location + 1).ToString), _Button)
                             With ButtonAtBelow
@@ -1681,7 +1681,7 @@ Public Module ModuleGeneral
                             ButtonToDrop.SetNewButtonLocationUpdateXML(Location, AreaToUpdate)
                             DropButtonHereAndMoveDown(ButtonAtBelow, Location + 1 + AreaNavColumns, AreaToUpdate)
 
-                        ElseIf LocationButtonAtBelow = LocationButtonInfo.DoubleButtonLeftPart Then
+                        ElseIf LocationButtonAtRight = LocationButtonInfo.DoubleButtonLeftPart Then
                             AreaToUpdate.Controls.RemoveByKey(Location.ToString)
                             ButtonAtBelow = CType(AreaToUpdate.Controls.Item((Location + 1).ToString), _Button)
                             With ButtonAtBelow
@@ -1696,7 +1696,7 @@ Public Module ModuleGeneral
                         End If
 
                     Case LocationButtonInfo.SingleButton
-                        If LocationButtonAtBelow = LocationButtonInfo.FillerButton Then
+                        If LocationButtonAtRight = LocationButtonInfo.FillerButton Then
                             AreaToUpdate.Controls.RemoveByKey((Location + 1).ToString)
                             ButtonAtBelow = CType(AreaToUpdate.Controls.Item((Location).ToString), _Button)
                             With ButtonAtBelow
@@ -1706,7 +1706,7 @@ Public Module ModuleGeneral
                             ButtonToDrop.SetNewButtonLocationUpdateXML(Location, AreaToUpdate)
                             DropButtonHereAndMoveDown(ButtonAtBelow, Location + AreaNavColumns, AreaToUpdate)
 
-                        ElseIf LocationButtonAtBelow = LocationButtonInfo.SingleButton Then
+                        ElseIf LocationButtonAtRight = LocationButtonInfo.SingleButton Then
                             ButtonAtBelow = CType(AreaToUpdate.Controls.Item((Location).ToString), _Button)
                             With ButtonAtBelow
                                 .Name = .Name + "temp"
@@ -1722,7 +1722,7 @@ Public Module ModuleGeneral
                             DropButtonHereAndMoveDown(ButtonAtBelow, Location + AreaNavColumns, AreaToUpdate)
                             DropButtonHereAndMoveDown(ButtonAtRight, Location + 1 + AreaNavColumns, AreaToUpdate)
 
-                        ElseIf LocationButtonAtBelow = LocationButtonInfo.DoubleButtonLeftPart Then
+                        ElseIf LocationButtonAtRight = LocationButtonInfo.DoubleButtonLeftPart Then
                             'Add a new filler
                             ButtonTagNew = GetButtonTag(BtnType.BtnFillerNav, AreaEnum.AreaNav, "", "", Location + 2)
                             AreaToUpdate.Controls.Add(New _Button(ButtonTagNew))
@@ -1753,8 +1753,8 @@ Public Module ModuleGeneral
                         DropButtonHereAndMoveDown(ButtonAtBelow, Location + AreaNavColumns, AreaToUpdate)
 
                     Case LocationButtonInfo.DoubleButtonRightPart
-                        If LocationButtonAtBelow = LocationButtonInfo.FillerButton Then
-                            'Remove LocationButtonAtBelow add new filler of this right button
+                        If LocationButtonAtRight = LocationButtonInfo.FillerButton Then
+                            'Remove LocationButtonAtRight add new filler of this right button
                             AreaToUpdate.Controls.RemoveByKey((Location + 1).ToString)
                             'Add a new filler
                             ButtonTagNew = GetButtonTag(BtnType.BtnFillerNav, AreaEnum.AreaNav, "", "", Location - 1)
@@ -1769,7 +1769,7 @@ Public Module ModuleGeneral
                             ButtonToDrop.SetNewButtonLocationUpdateXML(Location, AreaToUpdate)
                             DropButtonHereAndMoveDown(ButtonAtBelow, Location - 1 + AreaNavColumns, AreaToUpdate)
 
-                        ElseIf LocationButtonAtBelow = LocationButtonInfo.SingleButton Then
+                        ElseIf LocationButtonAtRight = LocationButtonInfo.SingleButton Then
                             'Add a new filler
                             ButtonTagNew = GetButtonTag(BtnType.BtnFillerNav, AreaEnum.AreaNav, "", "", Location - 1)
                             AreaToUpdate.Controls.Add(New _Button(ButtonTagNew))
@@ -1791,7 +1791,7 @@ Public Module ModuleGeneral
                             DropButtonHereAndMoveDown(ButtonAtBelow, Location - 1 + AreaNavColumns, AreaToUpdate)
                             DropButtonHereAndMoveDown(ButtonAtRight, Location + 1 + AreaNavColumns, AreaToUpdate)
 
-                        ElseIf LocationButtonAtBelow = LocationButtonInfo.DoubleButtonLeftPart Then
+                        ElseIf LocationButtonAtRight = LocationButtonInfo.DoubleButtonLeftPart Then
                             ButtonAtBelow = CType(AreaToUpdate.Controls.Item((Location - 1).ToString), _Button)
                             With ButtonAtBelow
                                 .Name = .Name + "temp"

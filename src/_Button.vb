@@ -315,44 +315,44 @@ Public Class _Button
 
     Private Sub _Button_DragDrop(sender As Object, e As System.Windows.Forms.DragEventArgs) Handles Me.DragDrop
         Try
-            Dim temp_btn As _Button = sender
-            Dim new_btn_from_menuString As ButtonTagStructure = temp_btn.Tag
-            Dim actualpanel_iN As _Panel = temp_btn.Parent
-            Dim actualpanel_iN_parent As _PanelContainer = actualpanel_iN.Parent
+            Dim TargetButton As _Button = sender
+            Dim TargetTag As ButtonTagStructure = TargetButton.Tag
+            Dim TargetArea As _Panel = TargetButton.Parent
+            Dim TargetContainer As _PanelContainer = TargetArea.Parent
 
-            SetBtnDesign(temp_btn, temp_btn.TheBtnType, BtnStyle.StyleDefault)
+            SetBtnDesign(TargetButton, TargetButton.TheBtnType, BtnStyle.StyleDefault)
 
             ' The modes are tried in this order: first the insert modes set by DragOver, then the
             ' double-size case, then a plain swap in which the target is removed and the dragged
             ' button takes its index.
             If DropAndMoveRestRight Then  'drop boto arrastrat a la posicio actual i mou els altres botons
-                ButtonDragging.Parent = temp_btn.Parent
-                DropButtonHereAndMoveRight(ButtonDragging, new_btn_from_menuString.index, Nothing)
+                ButtonDragging.Parent = TargetButton.Parent
+                DropButtonHereAndMoveRight(ButtonDragging, TargetTag.index, Nothing)
             ElseIf DropAndMoveRestDown Then  'drop boto arrastrat a la primera posicio de la pantalla i mou els altres enavant fins la darrera
-                ButtonDragging.Parent = temp_btn.Parent
-                DropButtonHereAndMoveDown(ButtonDragging, new_btn_from_menuString.index, actualpanel_iN)
+                ButtonDragging.Parent = TargetButton.Parent
+                DropButtonHereAndMoveDown(ButtonDragging, TargetTag.index, TargetArea)
             ElseIf ButtonDraggingTag.DoubleSize Then 'el botó que arrastrem es dobleNavSize
-                ButtonDragging.Parent = temp_btn.Parent
-                DropButtonHereAndMoveRight(ButtonDragging, new_btn_from_menuString.index, Nothing)
+                ButtonDragging.Parent = TargetButton.Parent
+                DropButtonHereAndMoveRight(ButtonDragging, TargetTag.index, Nothing)
                 'Warn If there is an empty place only at last and first positions (NavArea Only) double size button don't fit
-                If (((new_btn_from_menuString.index + 1) Mod AreaNavColumns) = 0) And (actualpanel_iN.index_right = 0) Then
-                    GetNewArea(UseCurrentContainer, AreaEnum.AreaNav, True, actualpanel_iN_parent, Nothing, False)
+                If (((TargetTag.index + 1) Mod AreaNavColumns) = 0) And (TargetArea.index_right = 0) Then
+                    GetNewArea(UseCurrentContainer, AreaEnum.AreaNav, True, TargetContainer, Nothing, False)
                 End If
             Else
-                actualpanel_iN.Controls.Remove(temp_btn) 'elimina el botó de la posició del destí NO passo tag per evitar falsos positius en notificacio nou boton de BuildArea
-                ButtonDragging.SetNewButtonLocationUpdateXML(new_btn_from_menuString.index, actualpanel_iN) 'asigna índex calcula posicio i afeigeix el tag al xml movent el botó emmagatemat a ButtonDragging
+                TargetArea.Controls.Remove(TargetButton) 'elimina el botó de la posició del destí NO passo tag per evitar falsos positius en notificacio nou boton de BuildArea
+                ButtonDragging.SetNewButtonLocationUpdateXML(TargetTag.index, TargetArea) 'asigna índex calcula posicio i afeigeix el tag al xml movent el botó emmagatemat a ButtonDragging
                 ' SetNewButtonLocationUpdateXML replaced the tag, so it is read again before the
                 ' index test.
                 ButtonDraggingTag = ButtonDragging.Tag
                 ' Index mod columns = 0 is the last column, which with 5 columns means indexes 5,
                 ' 10 and 15. With no page to the right, a new page of the container's own area
                 ' type is added.
-                If ButtonDraggingTag.index Mod AreaNavColumns = 0 And actualpanel_iN.index_right = 0 Then
-                    Select Case actualpanel_iN_parent.local_area
+                If ButtonDraggingTag.index Mod AreaNavColumns = 0 And TargetArea.index_right = 0 Then
+                    Select Case TargetContainer.local_area
                         Case AreaEnum.AreaNav
-                            GetNewArea(UseCurrentContainer, AreaEnum.AreaNav, True, actualpanel_iN_parent, Nothing, False)
+                            GetNewArea(UseCurrentContainer, AreaEnum.AreaNav, True, TargetContainer, Nothing, False)
                         Case AreaEnum.AreaMenu
-                            GetNewArea(UseCurrentContainer, AreaEnum.AreaMenu, True, actualpanel_iN_parent, Nothing, False)
+                            GetNewArea(UseCurrentContainer, AreaEnum.AreaMenu, True, TargetContainer, Nothing, False)
                     End Select
                 End If
             End If
@@ -360,7 +360,7 @@ Public Class _Button
             ' time.
             StopDragInsertIndicators(Nothing, Nothing)
             SaveXML()
-            actualpanel_iN_parent.Refresh()
+            TargetContainer.Refresh()
         Catch ex As Exception
             ShowError(MsgErrorId.err_codigo, "_Button/_Button_Dragdrop: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
@@ -629,10 +629,10 @@ Public Class _Button
     End Sub
     Public Sub _Button_MouseMove(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If local_disable_events_dummy_buttons Then Exit Sub
-        Dim wasteofmemory As New Object
+        Dim locker As New Object
         Try
             Dim MousePosic As Point = Cursor.Position
-            SyncLock wasteofmemory
+            SyncLock locker
 
                 PanelToScroll = sender.parent.parent
 
@@ -705,10 +705,10 @@ Public Class _Button
                 End If
 
             End SyncLock
-            wasteofmemory = Nothing
+            locker = Nothing
 
         Catch ex As Exception
-            wasteofmemory = Nothing
+            locker = Nothing
             ShowError(MsgErrorId.err_codigo, "_Button/MouseMove: " & ex.Message & vbNewLine & vbNewLine & ex.StackTrace, False, True, False)
         End Try
     End Sub
@@ -748,19 +748,19 @@ Public Class _Button
     ''' </summary>
     Public Sub AddFillersInDragStartArea()
         Try
-            Dim Typus As ButtonTagStructure
+            Dim FillerTag As ButtonTagStructure
             If ButtonDragging.area = AreaEnum.AreaNav Then
-                Typus = GetButtonTag(BtnType.BtnFillerNav, AreaEnum.AreaNav, "", "", ButtonDraggingTag.index)
+                FillerTag = GetButtonTag(BtnType.BtnFillerNav, AreaEnum.AreaNav, "", "", ButtonDraggingTag.index)
             Else
-                Typus = GetButtonTag(BtnType.BtnFiller, AreaEnum.AreaMenu, "", "", ButtonDraggingTag.index)
+                FillerTag = GetButtonTag(BtnType.BtnFiller, AreaEnum.AreaMenu, "", "", ButtonDraggingTag.index)
             End If
             ButtonDragging.Name = "000"
-            ButtonDragFiller = New _Button(Typus)
+            ButtonDragFiller = New _Button(FillerTag)
             Parent.Controls.Add(ButtonDragFiller)
 
             If ButtonDraggingTag.DoubleSize Then
-                Typus.index = Typus.index + 1
-                ButtonDragFiller2 = New _Button(Typus)
+                FillerTag.index = FillerTag.index + 1
+                ButtonDragFiller2 = New _Button(FillerTag)
                 Parent.Controls.Add(ButtonDragFiller2)
             Else
                 ' Reset so that a cancel does not try to remove a filler left from an earlier

@@ -168,18 +168,18 @@ Public Class _Panel
 
 
         For j As Integer = 0 To ModuleGeneral.AreaNavRows - 1
-            Dim intButton As _Button = Me.Controls((local_buttons_max - (j * ModuleGeneral.AreaNavColumns)).ToString)
-            If Not IsNothing(intButton) Then
-                If intButton.TheBtnType <> ModuleGeneral.BtnType.BtnFillerNav And intButton.TheBtnType <> ModuleGeneral.BtnType.BtnFiller Then
+            Dim LastColumnButton As _Button = Me.Controls((local_buttons_max - (j * ModuleGeneral.AreaNavColumns)).ToString)
+            If Not IsNothing(LastColumnButton) Then
+                If LastColumnButton.TheBtnType <> ModuleGeneral.BtnType.BtnFillerNav And LastColumnButton.TheBtnType <> ModuleGeneral.BtnType.BtnFiller Then
 
                     Return True
 
                 End If
             End If
 
-            intButton = Me.Controls((local_buttons_max - (j * ModuleGeneral.AreaNavColumns) - 1).ToString) 'Check if a double button takes 2 columns, if so verify the 2nd col as well
-            If Not IsNothing(intButton) Then
-                If intButton.doublebutton Then
+            LastColumnButton = Me.Controls((local_buttons_max - (j * ModuleGeneral.AreaNavColumns) - 1).ToString) 'Check if a double button takes 2 columns, if so verify the 2nd col as well
+            If Not IsNothing(LastColumnButton) Then
+                If LastColumnButton.doublebutton Then
                     Return True
                 End If
             End If
