@@ -346,14 +346,14 @@ Partial Public Class FormMain
     End Sub
     Public Sub _Button_MouseEnter(ByVal sender As System.Object, ByVal e As System.EventArgs, Optional ByVal Dragging As Boolean = False)
         Dim MyBtn As _Button = CType(sender, _Button)
-        Dim MyBtnTag As ButtonTagStructure = CType(CType(sender, _Button).Tag, ButtonTagStructure)
+        Dim MyBtnTag As ButtonTagStructure = CType(MyBtn.Tag, ButtonTagStructure)
         Try
             FormMain.TimerShowMenuRelatedContainers.Stop()
             FormMain.DisplayControlOnButtonTimer.Stop()
 
             If Me.PanelTopMenu.Top = 0 Then
-                Me.InitHideMenuTopTimer.Interval = DelayInitHideMenuTop
-                Me.InitHideMenuTopTimer.Start()
+                InitHideMenuTopTimer.Interval = DelayInitHideMenuTop
+                InitHideMenuTopTimer.Start()
             End If
 
             SetBtnDesign(MyBtn, MyBtn.TheBtnType, BtnStyle.StyleOnHover)
@@ -413,7 +413,7 @@ Partial Public Class FormMain
         Dim _ButtonRight As _Button = Nothing
         Try
             ShowAgainButtonIconAndStopTimer()
-            Select Case CType(_ButtonIn.TheBtnType, BtnType)
+            Select Case _ButtonIn.TheBtnType
                 Case BtnType.BtnNav
                     ControlToShowInButton = Me.PanelControl
                 Case BtnType.BtnFillerNav

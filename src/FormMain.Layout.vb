@@ -250,8 +250,6 @@ Partial Public Class FormMain
             AreaNavMaxButtons = AreaNavColumns * AreaNavRows
             AreaMenuMaxButtons = AreaNavColumns
 
-            AreaMenuMaxButtons = AreaNavColumns
-
             ' init the gui
             'init Topmenu
             PanelTopMenu.Top = 0
@@ -437,7 +435,7 @@ Partial Public Class FormMain
             'Center Middle Vertical Left Panel Menu's
             For Each Control As Button In PanelControl.Controls
                 ' Bottom-aligns the buttons 4 px above the panel's lower edge.
-                Control.Top = CInt(PanelControl.Height - Control.Height - 4)
+                Control.Top = PanelControl.Height - Control.Height - 4
             Next
 
             ' 1800000 ms is 30 minutes. The timer is only configured here and left stopped.

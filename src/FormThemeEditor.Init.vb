@@ -93,7 +93,7 @@ Partial Public Class FormThemeEditor
 
         Try
             ' Init ComboBoxThemes
-            FormMain.ThemesDataSet.Tables("Theme").DefaultView.RowFilter = String.Format("Id >'{0}'", CStr(0))
+            FormMain.ThemesDataSet.Tables("Theme").DefaultView.RowFilter = String.Format("Id >'{0}'", 0)
             FormMain.ThemesDataSet.Tables("Theme").DefaultView.Sort = "Name"
             ' Binding a DataTable uses its DefaultView, so the Id filter and the Name sort set
             ' just above decide which themes the list shows and in what order.

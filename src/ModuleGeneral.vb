@@ -1065,7 +1065,7 @@ Public Module ModuleGeneral
     ''' </summary>
     Public Function CreateThemeButton(ByVal NodeTheme As XElement) As Button
         Try
-            Dim BtnTag As BtnTagThemeStructure
+            Dim BtnTag As New BtnTagThemeStructure
             With BtnTag
                 .Id = NodeTheme.Element("Id").Value
                 .Name = NodeTheme.Element("Name").Value
