@@ -1,6 +1,6 @@
 Imports Norvovia
 
-''' <summary>J4 browse, J5 launch.</summary>
+''' <summary>Browsing the menus and launching a tile.</summary>
 Public Class BrowseTests
 
     Private Shared Function Tree() As XElement()

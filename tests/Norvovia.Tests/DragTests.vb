@@ -1,6 +1,6 @@
 Imports Norvovia
 
-''' <summary>J15 rearrange: the drop side of a drag (Mono's drag loop follows the real pointer, which the licence prompt holds).</summary>
+''' <summary>Rearranging tiles: the drop side of a drag (Mono's drag loop follows the real pointer, which the licence prompt holds).</summary>
 Public Class DragTests
 
     ''' <summary>What the drag handle sets before its DoDragDrop.</summary>

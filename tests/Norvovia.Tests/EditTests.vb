@@ -1,6 +1,6 @@
 Imports Norvovia
 
-''' <summary>J6 to J14: adding, editing and deleting tiles and menus.</summary>
+''' <summary>Adding, editing and deleting tiles and menus.</summary>
 Public Class EditTests
 
     Private Shared Function Tree() As XElement()

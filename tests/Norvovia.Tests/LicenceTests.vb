@@ -1,6 +1,6 @@
 Imports Norvovia
 
-''' <summary>J2: the handshake against the refusing licence stand-in.</summary>
+''' <summary>The licence handshake against the refusing licence stand-in.</summary>
 Public Class LicenceTests
 
     Private Shared Sub Type(Text As String)

@@ -1,6 +1,6 @@
 Imports Norvovia
 
-''' <summary>J16: the pages of an area scroll.</summary>
+''' <summary>The pages of an area scroll.</summary>
 Public Class ScrollTests
 
     ''' <summary>Presses on the tile at Pressed and moves the pointer 100 pixels left, button held.</summary>

@@ -1,6 +1,6 @@
 Imports Norvovia
 
-''' <summary>J17 themes bar, J18 theme editor.</summary>
+''' <summary>The themes bar and the theme editor.</summary>
 Public Class ThemeTests
 
     Private Shared Function SavedTheme(Name As String) As XElement

@@ -1,6 +1,6 @@
 Imports Norvovia
 
-''' <summary>J19 language, J20 hide and show, J21 close, J22 message box, J23 update notice.</summary>
+''' <summary>Language, hiding and showing, closing, the message box and the update notice.</summary>
 Public Class WindowTests
 
     Private Shared Function StoredLanguage() As String
