@@ -826,9 +826,9 @@ Public Module ModuleGeneral
     Public Function ImageResizeAndSave(ByVal strImageSrcPath As String, ByVal strImageDesPath As String, _
                       Optional ByVal intWidth As Integer = 0, Optional ByVal intHeight As Integer = 0) As Boolean
 
-        Dim System_Drawing_Imaging_ImageFormat As System.Drawing.Imaging.ImageFormat
-        Dim System_Drawing_Bitmap As System.Drawing.Bitmap
-        Dim System_Drawing_Image As System.Drawing.Image
+        Dim SourceFormat As System.Drawing.Imaging.ImageFormat
+        Dim ResizedBitmap As System.Drawing.Bitmap
+        Dim SourceImage As System.Drawing.Image
 
         Try
             'Check if the file exists
@@ -837,36 +837,36 @@ Public Module ModuleGeneral
             End If
 
             'Get Source Width/Height
-            System_Drawing_Image = Drawing.Image.FromFile(strImageSrcPath.Replace("\"c, IO.Path.DirectorySeparatorChar))
+            SourceImage = Drawing.Image.FromFile(strImageSrcPath.Replace("\"c, IO.Path.DirectorySeparatorChar))
 
             ' Requested sizes larger than the source are cut to the source size, so images are
             ' never enlarged. A size of 0 is derived from the other one to keep the aspect ratio,
             ' truncated: a 400 × 300 source with width 120 gives height 300 × 120 / 400 = 90. Both
             ' 0 keeps the original size; both given can change the aspect ratio.
-            If (intWidth > System_Drawing_Image.Width) Then intWidth = System_Drawing_Image.Width
-            If (intHeight > System_Drawing_Image.Height) Then intHeight = System_Drawing_Image.Height
+            If (intWidth > SourceImage.Width) Then intWidth = SourceImage.Width
+            If (intHeight > SourceImage.Height) Then intHeight = SourceImage.Height
 
             If (intWidth = 0 And intHeight = 0) Then
-                intWidth = System_Drawing_Image.Width
-                intHeight = System_Drawing_Image.Height
+                intWidth = SourceImage.Width
+                intHeight = SourceImage.Height
             ElseIf (intHeight = 0 And intWidth <> 0) Then
-                intHeight = CInt(Fix((System_Drawing_Image.Height * intWidth) / System_Drawing_Image.Width))
+                intHeight = CInt(Fix((SourceImage.Height * intWidth) / SourceImage.Width))
             ElseIf (intWidth = 0 And intHeight <> 0) Then
-                intWidth = CInt(Fix((System_Drawing_Image.Width * intHeight) / System_Drawing_Image.Height))
+                intWidth = CInt(Fix((SourceImage.Width * intHeight) / SourceImage.Height))
             End If
 
 
             'Create new blank bitmap
-            System_Drawing_Bitmap = New Bitmap(System_Drawing_Image, intWidth, intHeight)
+            ResizedBitmap = New Bitmap(SourceImage, intWidth, intHeight)
 
             'Get Format
-            System_Drawing_Imaging_ImageFormat = System_Drawing_Image.RawFormat
+            SourceFormat = SourceImage.RawFormat
 
             ' The source is released before the delete and the save because Image.FromFile keeps
             ' the file locked while the image exists. The format is read first for the same
             ' reason.
-            System_Drawing_Image.Dispose()
-            System_Drawing_Image = Nothing
+            SourceImage.Dispose()
+            SourceImage = Nothing
 
             'Overwrite Source
             If strImageSrcPath = strImageDesPath Then
@@ -874,9 +874,9 @@ Public Module ModuleGeneral
             End If
 
             'Save the resized file as the destination path using the original ImageFormat
-            System_Drawing_Bitmap.Save(strImageDesPath.Replace("\"c, IO.Path.DirectorySeparatorChar), System_Drawing_Imaging_ImageFormat)
+            ResizedBitmap.Save(strImageDesPath.Replace("\"c, IO.Path.DirectorySeparatorChar), SourceFormat)
 
-            System_Drawing_Bitmap.Dispose()
+            ResizedBitmap.Dispose()
 
             Return True
 
